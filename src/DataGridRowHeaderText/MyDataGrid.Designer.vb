@@ -1,0 +1,21 @@
+Namespace DataGridRowHeaderText
+Partial Class MyDataGrid
+    Inherits DataGrid
+
+    Private components As System.ComponentModel.IContainer
+
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If components IsNot Nothing Then
+                components.Dispose()
+            End If
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    Private Sub InitializeComponent()
+        components = New System.ComponentModel.Container()
+    End Sub
+
+End Class
+End Namespace

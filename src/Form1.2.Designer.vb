@@ -1,0 +1,50 @@
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents M_B62 As M_Button.M_Button
+    Friend WithEvents M_B61 As M_Button.M_Button
+    Friend WithEvents M_B55 As M_Button.M_Button
+    Friend WithEvents M_B54 As M_Button.M_Button
+    Friend WithEvents M_B53 As M_Button.M_Button
+    Friend WithEvents M_B52 As M_Button.M_Button
+    Friend WithEvents M_B51 As M_Button.M_Button
+    Friend WithEvents M_B45 As M_Button.M_Button
+    Friend WithEvents M_B44 As M_Button.M_Button
+    Friend WithEvents M_B43 As M_Button.M_Button
+    Friend WithEvents M_B42 As M_Button.M_Button
+    Friend WithEvents M_B41 As M_Button.M_Button
+    Friend WithEvents M_B35 As M_Button.M_Button
+    Friend WithEvents M_B34 As M_Button.M_Button
+    Friend WithEvents M_B33 As M_Button.M_Button
+    Friend WithEvents M_B32 As M_Button.M_Button
+    Friend WithEvents M_B31 As M_Button.M_Button
+    Friend WithEvents M_B25 As M_Button.M_Button
+    Friend WithEvents M_B24 As M_Button.M_Button
+    Friend WithEvents M_B23 As M_Button.M_Button
+    Friend WithEvents M_B22 As M_Button.M_Button
+    Friend WithEvents M_B21 As M_Button.M_Button
+    Friend WithEvents M_B15 As M_Button.M_Button
+    Friend WithEvents M_B14 As M_Button.M_Button
+    Friend WithEvents M_B13 As M_Button.M_Button
+    Friend WithEvents M_B12 As M_Button.M_Button
+    Friend WithEvents M_B11 As M_Button.M_Button
+    Friend WithEvents M_B8 As M_Button.M_Button
+    Friend WithEvents M_B2 As M_Button.M_Button
+    Friend WithEvents M_B7 As M_Button.M_Button
+    Friend WithEvents M_B1 As M_Button.M_Button
+    Friend WithEvents M_B6 As M_Button.M_Button
+    Friend WithEvents M_B0 As M_Button.M_Button
+    Friend WithEvents M_B5 As M_Button.M_Button
+    Friend WithEvents M_B4 As M_Button.M_Button
+    Friend WithEvents M_B9 As M_Button.M_Button
+    Friend WithEvents M_B3 As M_Button.M_Button
+    Friend WithEvents M_B012 As M_Button.M_Button
+    Friend WithEvents M_B011 As M_Button.M_Button
+    Friend WithEvents M_B010 As M_Button.M_Button
+    Friend WithEvents M_B009 As M_Button.M_Button
+    Friend WithEvents M_B008 As M_Button.M_Button
+    Friend WithEvents M_B007 As M_Button.M_Button
+    Friend WithEvents M_B006 As M_Button.M_Button
+    Friend WithEvents M_B005 As M_Button.M_Button
+    Friend WithEvents M_B004 As M_Button.M_Button
+End Class

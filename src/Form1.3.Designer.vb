@@ -1,0 +1,52 @@
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents M_B003 As M_Button.M_Button
+    Friend WithEvents M_B002 As M_Button.M_Button
+    Friend WithEvents M_B001 As M_Button.M_Button
+    Friend WithEvents M_Bre As M_Button.M_Button
+    Friend WithEvents M_Bdel As M_Button.M_Button
+    Friend WithEvents M_Bsp As M_Button.M_Button
+    Friend WithEvents M_Bn As M_Button.M_Button
+    Friend WithEvents M_Ba As M_Button.M_Button
+    Friend WithEvents M_Bo As M_Button.M_Button
+    Friend WithEvents M_Bb As M_Button.M_Button
+    Friend WithEvents M_Bp As M_Button.M_Button
+    Friend WithEvents M_Bc As M_Button.M_Button
+    Friend WithEvents M_Bq As M_Button.M_Button
+    Friend WithEvents M_Bd As M_Button.M_Button
+    Friend WithEvents M_Br As M_Button.M_Button
+    Friend WithEvents M_Be As M_Button.M_Button
+    Friend WithEvents M_Bs As M_Button.M_Button
+    Friend WithEvents M_Bf As M_Button.M_Button
+    Friend WithEvents M_Bt As M_Button.M_Button
+    Friend WithEvents M_Bg As M_Button.M_Button
+    Friend WithEvents M_Bu As M_Button.M_Button
+    Friend WithEvents M_Bh As M_Button.M_Button
+    Friend WithEvents M_Bv As M_Button.M_Button
+    Friend WithEvents M_Bi As M_Button.M_Button
+    Friend WithEvents M_Bw As M_Button.M_Button
+    Friend WithEvents M_Bj As M_Button.M_Button
+    Friend WithEvents M_Bx As M_Button.M_Button
+    Friend WithEvents M_Bk As M_Button.M_Button
+    Friend WithEvents M_By As M_Button.M_Button
+    Friend WithEvents M_Bl As M_Button.M_Button
+    Friend WithEvents M_Bz As M_Button.M_Button
+    Friend WithEvents M_Bm As M_Button.M_Button
+    Friend WithEvents txt_Tyosyameir As System.Windows.Forms.TextBox
+    Friend WithEvents txt_Naiyou As System.Windows.Forms.TextBox
+    Friend WithEvents pl_name As System.Windows.Forms.Panel
+    Friend WithEvents pl_Author As System.Windows.Forms.Panel
+    Friend WithEvents pl_Content As System.Windows.Forms.Panel
+    Friend WithEvents M_Button51 As M_Button.M_Button
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents txt_Syomei As System.Windows.Forms.TextBox
+    Friend WithEvents grp_Search As System.Windows.Forms.GroupBox
+    Friend WithEvents but_search As M_Button.M_Button
+    Friend WithEvents Panel5 As System.Windows.Forms.Panel
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents PictureBox4 As System.Windows.Forms.PictureBox
+    Friend WithEvents PictureBox3 As System.Windows.Forms.PictureBox
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+End Class

@@ -1,0 +1,4 @@
+Partial Public Class frm_Etc_Yoyaku
+    Inherits System.Windows.Forms.Form
+
+End Class
