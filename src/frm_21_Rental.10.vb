@@ -15,7 +15,6 @@ Partial Public Class frm_21_Rental
     Inherits System.Windows.Forms.Form
 
 
-    Private Declare Function PlaySound Lib "winmm.dll" Alias "PlaySoundA" (ByVal lpszName As String, ByVal hModule As Integer, ByVal dwFlags As Integer) As Integer
 
     ''' <summary>
     ''' Runs each time the single code box loses focus after a scan. An empty box does nothing, so

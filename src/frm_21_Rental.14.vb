@@ -7,10 +7,6 @@ Imports System.Runtime.InteropServices
 Partial Public Class frm_21_Rental
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' A Declare without Ansi or Unicode marshals strings as ANSI, which matches PlaySoundA.
-    ''' </summary>
-    Private Declare Function PlaySound Lib "winmm.dll" Alias "PlaySoundA" (ByVal lpszName As String, ByVal hModule As Int32, ByVal dwFlags As Int32) As Int32 'サウンド再生APIの宣言
 
     ''' <summary>
     ''' Checks the borrower's open loans against the limit for m_strGuestType. In media mode it

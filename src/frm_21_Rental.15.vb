@@ -6,55 +6,6 @@ Imports main.clsResult
 Partial Public Class frm_21_Rental
     Inherits System.Windows.Forms.Form
 
-#Region "変数定義"
-    Private Cn As SqlClient.SqlConnection
-    Private SQL As SqlClient.SqlCommand
-    Private WAV2 As String
-    ''' <summary>
-    ''' dr is shared by sCount and SerchRentalPeriod, and each closes it in its Finally.
-    ''' </summary>
-    Private dr As SqlClient.SqlDataReader
-    Private Yoyaku_f As Integer
-    Private IndRenPer_S As Integer
-    Private RentalPeriodFlag_S As Integer
-    Private ERR_F As Integer
-    Private m_gBaseInfo As BaseInfo
-
-    Private m_LOCAL_MSG() As String
-#End Region
-
-    Friend WithEvents Label3 As System.Windows.Forms.Label
-    Friend WithEvents lbl_Simei2 As System.Windows.Forms.Label
-    Friend WithEvents txt_AllCode As System.Windows.Forms.TextBox
-    Friend WithEvents txt_Return As System.Windows.Forms.Label
-    Friend WithEvents lbl_action As System.Windows.Forms.Label
-    Friend WithEvents lbl_siryoumei As System.Windows.Forms.Label
-    Friend WithEvents lbl_BookName As System.Windows.Forms.Label
-    Friend WithEvents lbl_Gakka As System.Windows.Forms.Label
-    Friend WithEvents lbl_Gakunen As System.Windows.Forms.Label
-    Friend WithEvents lbl_Class As System.Windows.Forms.Label
-    Friend WithEvents lbl_Seikyu As System.Windows.Forms.Label
-    Friend WithEvents lbl_Proc As System.Windows.Forms.Label
-
-    Friend WithEvents Mssage As System.Windows.Forms.Label
-
-    ''' <summary>
-    ''' The ANSI entry point is used, so the file path is passed as an ANSI string.
-    ''' </summary>
-    Private Declare Function PlaySound Lib "winmm.dll" Alias _
-       "PlaySoundA" (ByVal lpszName As String, _
-                     ByVal hModule As Int32, _
-                     ByVal dwFlags As Int32) As Int32
-    Friend WithEvents btu_Torikesi As M_Button.M_Button
-    Friend WithEvents txt_BooksCode As System.Windows.Forms.TextBox
-    Friend WithEvents txt_GuestCode As System.Windows.Forms.TextBox
-    Friend WithEvents txt_Simei As System.Windows.Forms.Label
-    Friend WithEvents Label2 As System.Windows.Forms.Label
-    Private Flg_Cancel As Integer
-    Private m_strGuestType As String
-    Private m_clsResql As clsReSql
-    Private m_Connection As String
-
     ''' <summary>
     ''' Counts the pupil's items still on loan whose lending date falls in the current school year,
     ''' April to March. Any error is shown in a message box and counts as 0.
@@ -467,12 +418,6 @@ Partial Public Class frm_21_Rental
         End If
     End Function
 
-    Dim Nitiji_K As String
-    Private m_strBeforeGuest As String
-    Private m_strBeforeSimei As String
-    Private m_strBeforeSyoribi As String
-    Private m_strBeforeBookNo As String
-    Private m_strBeforeSyori As String
 
     ''' <summary>
     ''' Marks the open loan for BookNo as returned with the date in Nitiji_K, shows who returned

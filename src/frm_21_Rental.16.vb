@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.IO.File
 Imports System.Data.SqlClient
 Imports System.Data.Common
 Imports System.Drawing.Imaging

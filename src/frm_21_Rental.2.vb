@@ -483,7 +483,7 @@ Partial Public Class frm_21_Rental
 
             Cls = 0
 
-            lbl_Proc.Text = m_LOCAL_MSG.Item(10)
+            lbl_Proc.Text = m_LOCAL_MSG(10)
 
             Color_Chenge()
 
@@ -535,7 +535,7 @@ Partial Public Class frm_21_Rental
 
             Cls = 0
 
-            lbl_Proc.Text = m_LOCAL_MSG.Item(11)
+            lbl_Proc.Text = m_LOCAL_MSG(11)
 
             Color_Chenge()
 
@@ -589,7 +589,7 @@ Partial Public Class frm_21_Rental
 
             Cls = 0
 
-            lbl_Proc.Text = m_LOCAL_MSG.Item(10)
+            lbl_Proc.Text = m_LOCAL_MSG(10)
 
             Color_Chenge()
 

@@ -2,7 +2,7 @@ Imports System.Data.SqlClient
 Imports myLibrary
 Imports myLibrary.clsDB
 Imports myLibrary.clsCommon
-Imports myLibrary.clsCommon2
+Imports main.clsCommon2
 Imports main.clsCommon_REN
 
 Partial Public Class frm_21_Rental

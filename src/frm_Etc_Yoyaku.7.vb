@@ -554,7 +554,7 @@ Partial Public Class frm_Etc_Yoyaku
         'ListView初期設定
         LV_User.FullRowSelect = True
         LV_User.GridLines = True
-        LV_User.Sorting = SortOrder.None
+        LV_User.Sorting = Windows.Forms.SortOrder.None
         LV_User.View = View.Details
 
         '列ヘッダを定義
