@@ -65,6 +65,15 @@ Public Class clsCommon
             info.Mediumcheck = AsNumber(dr("媒体毎制限")) <> 0
             info.ReserveIndication_Name = AsNumber(dr("予約者名表示")) <> 0
             info.PeriodOverSound = AsNumber(dr("期間超過音"))
+            ' Closed weekdays (1 = Sunday … 7 = Saturday) and national holidays (10): "1" is closed.
+            info.gCloseDay.CloseDay1 = AsNumber(dr("休館日1")).ToString()
+            info.gCloseDay.CloseDay2 = AsNumber(dr("休館日2")).ToString()
+            info.gCloseDay.CloseDay3 = AsNumber(dr("休館日3")).ToString()
+            info.gCloseDay.CloseDay4 = AsNumber(dr("休館日4")).ToString()
+            info.gCloseDay.CloseDay5 = AsNumber(dr("休館日5")).ToString()
+            info.gCloseDay.CloseDay6 = AsNumber(dr("休館日6")).ToString()
+            info.gCloseDay.CloseDay7 = AsNumber(dr("休館日7")).ToString()
+            info.gCloseDay.CloseDay10 = AsNumber(dr("休館日10")).ToString()
         Catch ex As Exception
             ' frm_01_Main.Load reports an unreachable database to the user.
             clsCommon2.WriteExceptionLog("GetBaseinfo", ex)

@@ -46,7 +46,7 @@ Partial Public Class frm_13_Search
 
 
         '接続文字列の定義
-        Connection = "Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" + Strubg + "Sp_dbv50.mdb"
+        Connection = main.MC.Str.GetServerConnection()
 
         '並び替え検索設定ファイルのパス
         KensakuFILENAME = Strubg + "NarabikaeKensaku.xml"
