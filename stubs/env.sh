@@ -1,0 +1,7 @@
+# Sourced by start.sh and tests/run.sh: the screen, culture and stand-ins the program runs with.
+export LANG=ja_JP.UTF-8 MONO_IOMAP=all
+if [ -z "${DISPLAY:-}" ]; then
+  export DISPLAY=:99
+  pgrep -f "Xvfb :99" >/dev/null || { Xvfb :99 -screen 0 1280x1024x24 >/dev/null 2>&1 & sleep 1; }
+fi
+bash "$(dirname "${BASH_SOURCE[0]}")/SqlServer/start.sh" "$@"
