@@ -22,13 +22,13 @@ Public Module Support
     Private Sub Prepare()
         If Prepared Then Return
         Prepared = True
-        Dim from As String = AppDomain.CurrentDomain.BaseDirectory
+        Dim from As String = Path.GetDirectoryName(New Uri(GetType(main.frm_01_Main).Assembly.CodeBase).LocalPath) & "/"
         Dim target As String = Application.StartupPath
         If Path.GetFullPath(from).TrimEnd("/"c) = Path.GetFullPath(target).TrimEnd("/"c) Then Return
-        For Each name In {"SpJrConfig.xml", "NarabikaeKensaku.xml"}
-            File.Copy(Path.Combine(from, name), Path.Combine(target, name), True)
+        For Each name In Directory.GetFiles(from, "*.xml")
+            File.Copy(name, Path.Combine(target, Path.GetFileName(name)), True)
         Next
-        For Each folder In {"Database", "Wave", "images", "Bitmap", "Report"}
+        For Each folder In {"Database", "Wave", "images", "Images", "Bitmap", "Report"}
             For Each name In Directory.GetFiles(Path.Combine(from, folder), "*", SearchOption.AllDirectories)
                 Dim copy As String = Path.Combine(target, name.Substring(from.Length))
                 Directory.CreateDirectory(Path.GetDirectoryName(copy))
@@ -89,11 +89,13 @@ Public Module Support
 
     ''' <summary>Runs one statement on the main catalog with values as @p0, @p1, …</summary>
     Public Sub Exec(ByVal sql As String, ByVal ParamArray values() As Object)
+        MainForm()
         ExecOn(main.MC.Str.GetServerConnection(), sql, values)
     End Sub
 
     ''' <summary>Runs one statement on the past-year catalog 未返却図書60sql.</summary>
     Public Sub ExecKanendo(ByVal sql As String, ByVal ParamArray values() As Object)
+        MainForm()
         ExecOn(main.MC.Str.GetKanendoConnection(), sql, values)
     End Sub
 
@@ -109,10 +111,12 @@ Public Module Support
 
     ''' <summary>The rows of a query on the main catalog.</summary>
     Public Function Query(ByVal sql As String, ByVal ParamArray values() As Object) As DataTable
+        MainForm()
         Return QueryOn(main.MC.Str.GetServerConnection(), sql, values)
     End Function
 
     Public Function QueryKanendo(ByVal sql As String, ByVal ParamArray values() As Object) As DataTable
+        MainForm()
         Return QueryOn(main.MC.Str.GetKanendoConnection(), sql, values)
     End Function
 
