@@ -121,9 +121,10 @@ Public Class clsCommon
 
     ''' <summary>Sets the slot field of one settings group by its name.</summary>
     Private Shared Sub SetSlot(Of T)(ByRef group As T, ByVal name As String, ByVal value As Long)
-        Dim box As Object = group
+        ' Held as ValueType, not Object, so that Visual Basic does not copy the box on each use.
+        Dim box As ValueType = DirectCast(CObj(group), ValueType)
         GetType(T).GetField(name).SetValue(box, CInt(value))
-        group = CType(box, T)
+        group = DirectCast(CObj(box), T)
     End Sub
 
     Private Shared Function AsNumber(ByVal value As Object) As Long

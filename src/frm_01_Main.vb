@@ -697,7 +697,7 @@ Public Class frm_01_Main
          ' A blank start for tally 1 stops the whole update. Tallies 2 to 4 are not touched
          ' either.
          If (IN_集計スタート1 = defaultDate) OrElse
-            (IN_集計スタート1 = "") OrElse (IsDBNull(IN_集計スタート1)) OrElse
+            (IsDBNull(IN_集計スタート1)) OrElse
             (IN_集計スタート1 = System.DateTime.MinValue) Then
             Call clsCommon2.WriteTraceLog("IN_集計スタート1がDBから取得が空白またはNullのでした。frm_01_Main：UpdateKihonjyouhou", Nothing)
             Exit Sub
@@ -732,7 +732,7 @@ Public Class frm_01_Main
 
          ' Likewise, a blank end for tally 1 ends the update before anything is written.
          If (IN_集計エンド1 = defaultDate) OrElse
-            (IN_集計エンド1 = "") OrElse (IsDBNull(IN_集計エンド1)) OrElse
+            (IsDBNull(IN_集計エンド1)) OrElse
             (IN_集計エンド1 = System.DateTime.MinValue) Then
             IN_集計エンド1 = Date.ParseExact("1900/01/01", "yyyy/MM/dd", Nothing)
             Call clsCommon2.WriteTraceLog("DBから取得が空白またはNullの為IN_集計エンド1を1900/01/01にします。frm_01_Main：UpdateKihonjyouhou", Nothing)
@@ -765,7 +765,7 @@ Public Class frm_01_Main
             IN_集計名2 = ""
          End If
          ' Tallies 2 to 4 are optional. A blank date is kept as 1900/01/01 and is still written.
-         If (IN_集計スタート2 = defaultDate) Or (IN_集計スタート2 = "") Or (IsDBNull(IN_集計スタート2)) Then
+         If (IN_集計スタート2 = defaultDate) Or (IsDBNull(IN_集計スタート2)) Then
             IN_集計スタート2 = Date.ParseExact("1900/01/01", "yyyy/MM/dd", Nothing)
             Call clsCommon2.WriteTraceLog("DBから取得が空白またはNullの為IN_集計スタート2を1900/01/01にします。frm_01_Main：UpdateKihonjyouhou", Nothing)
          Else
@@ -790,7 +790,7 @@ Public Class frm_01_Main
             IN_集計スタート2 = Date.ParseExact(strIN_集計スタート2, "yyyy/MM/dd", Nothing)
          End If
 
-         If (IN_集計エンド2 = defaultDate) Or (IN_集計エンド2 = "") Or (IsDBNull(IN_集計エンド2)) Then
+         If (IN_集計エンド2 = defaultDate) Or (IsDBNull(IN_集計エンド2)) Then
             IN_集計エンド2 = Date.ParseExact("1900/01/01", "yyyy/MM/dd", Nothing)
             Call clsCommon2.WriteTraceLog("DBから取得が空白またはNullの為IN_集計エンド2を1900/01/01にします。frm_01_Main：UpdateKihonjyouhou", Nothing)
          Else
@@ -818,7 +818,7 @@ Public Class frm_01_Main
          If (IN_集計名3 = "") Or (IsDBNull(IN_集計名3)) Then
             IN_集計名3 = ""
          End If
-         If (IN_集計スタート3 = defaultDate) Or (IN_集計スタート3 = "") Or (IsDBNull(IN_集計スタート3)) Then
+         If (IN_集計スタート3 = defaultDate) Or (IsDBNull(IN_集計スタート3)) Then
             IN_集計スタート3 = Date.ParseExact("1900/01/01", "yyyy/MM/dd", Nothing)
             Call clsCommon2.WriteTraceLog("DBから取得が空白またはNullの為IN_集計スタート3を1900/01/01にします。frm_01_Main：UpdateKihonjyouhou", Nothing)
          Else
@@ -843,7 +843,7 @@ Public Class frm_01_Main
             IN_集計スタート3 = Date.ParseExact(strIN_集計スタート3, "yyyy/MM/dd", Nothing)
          End If
 
-         If (IN_集計エンド3 = defaultDate) Or (IN_集計エンド3 = "") Or (IsDBNull(IN_集計エンド3)) Then
+         If (IN_集計エンド3 = defaultDate) Or (IsDBNull(IN_集計エンド3)) Then
             IN_集計エンド3 = Date.ParseExact("1900/01/01", "yyyy/MM/dd", Nothing)
             Call clsCommon2.WriteTraceLog("DBから取得が空白またはNullの為IN_集計エンド3を1900/01/01にします。frm_01_Main：UpdateKihonjyouhou", Nothing)
          Else
@@ -871,7 +871,7 @@ Public Class frm_01_Main
          If (IN_集計名4 = "") Or (IsDBNull(IN_集計名4)) Then
             IN_集計名4 = ""
          End If
-         If (IN_集計スタート4 = defaultDate) Or (IN_集計スタート4 = "") Or (IsDBNull(IN_集計スタート4)) Then
+         If (IN_集計スタート4 = defaultDate) Or (IsDBNull(IN_集計スタート4)) Then
             IN_集計スタート4 = Date.ParseExact("1900/01/01", "yyyy/MM/dd", Nothing)
             Call clsCommon2.WriteTraceLog("DBから取得が空白またはNullの為IN_集計スタート4を1900/01/01にします。frm_01_Main：UpdateKihonjyouhou", Nothing)
          Else
@@ -896,7 +896,7 @@ Public Class frm_01_Main
             IN_集計スタート4 = Date.ParseExact(strIN_集計スタート4, "yyyy/MM/dd", Nothing)
          End If
 
-         If (IN_集計エンド4 = defaultDate) Or (IN_集計エンド4 = "") Or (IsDBNull(IN_集計エンド4)) Then
+         If (IN_集計エンド4 = defaultDate) Or (IsDBNull(IN_集計エンド4)) Then
             IN_集計エンド4 = Date.ParseExact("1900/01/01", "yyyy/MM/dd", Nothing)
             Call clsCommon2.WriteTraceLog("DBから取得が空白またはNullの為IN_集計エンド4を1900/01/01にします。frm_01_Main：UpdateKihonjyouhou", Nothing)
          Else

@@ -6,7 +6,7 @@ Public Class StandInTests
         MainForm()
         Exec("DELETE FROM Ｔ＿貸出 WHERE 登録番号 = @p0", 9000001)
         Exec("INSERT INTO Ｔ＿貸出 (登録番号, 生徒番号, 貸出年月日, 返却予定日, 貸出中フラグ) VALUES (@p0, @p1, @p2, @p3, @p4)",
-             9000001, "123", "2026/12/01", New Date(2026, 12, 15), 1)
+             9000001, "123", "2026/12/01", New Date(2026, 12, 15), True)
         Try
             Dim row = Query("SELECT 登録番号, 生徒番号, 貸出年月日, 貸出中フラグ, COUNT(*) AS 件数 FROM T_貸出 " &
                             "WHERE 登録番号 = @p0 GROUP BY 登録番号, 生徒番号, 貸出年月日, 貸出中フラグ", 9000001).Rows(0)

@@ -31,7 +31,7 @@ Public Class StartTests
         Exec("UPDATE Ｔ＿基本情報 SET 集計スタート1 = NULL WHERE ID=1")
         Try
             Fresh().Close()
-            Assert.True(WasShown("集計"))
+            Assert.True(WasShown("①"))
         Finally
             Exec("UPDATE Ｔ＿基本情報 SET 集計スタート1 = @p0 WHERE ID=1", start)
         End Try
