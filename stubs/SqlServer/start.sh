@@ -13,6 +13,9 @@ LOG="${SQLSERVER_LOG:-/tmp/SqlServerStandIn.log}"
 PIDFILE="$OUT.pid"
 ADDRESS="$(sed -n 's/^Address=//p' "$HERE/SqlServer.ini")"
 PORT="$(sed -n 's/^Port=//p' "$HERE/SqlServer.ini")"
+# SqlClient finds (local) through this machine's own name: listen where it points when that is a loopback address.
+HOSTADDR="$(getent hosts "$(hostname)" | awk '{print $1; exit}')"
+case "$HOSTADDR" in 127.*) ADDRESS="$HOSTADDR" ;; esac
 export DOTNET_NOLOGO=1 DOTNET_CLI_TELEMETRY_OPTOUT=1
 cd /
 
@@ -48,7 +51,7 @@ fi
 dotnet build "$HERE/SqlServer.vbproj" -c Release -o "$OUT" -nologo -v q >"$OUT.build.log" 2>&1 \
     || { cat "$OUT.build.log"; exit 1; }
 nohup dotnet "$OUT/SqlServerStandIn.dll" "$HERE/SqlServer.ini" \
-    "Postgres=Host=$PGADDRESS;Port=$PGPORT;Username=postgres" "$@" >>"$LOG" 2>&1 </dev/null &
+    "Postgres=Host=$PGADDRESS;Port=$PGPORT;Username=postgres" "Address=$ADDRESS" "$@" >>"$LOG" 2>&1 </dev/null &
 echo $! >"$PIDFILE"
 for _ in $(seq 1 300); do
     if listening; then
