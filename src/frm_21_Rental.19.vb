@@ -163,12 +163,12 @@ Partial Public Class frm_21_Rental
 #Region "txt_Simei_TextChanged"
     Private Sub txt_Simei_TextChanged1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txt_Simei.TextChanged
         If txt_Simei.Text = "*クラス貸出*" Then
-            ' Setting Text changes Value, so dtp_HenkouYotei_ValueChanged runs when the date
+            ' Setting Value (Mono's Text setter only parses CustomFormat) runs ValueChanged when the date
             ' differs. The period counts from the current time, not from dtp_Now. With
             ' ClassRentalPeriod = 14, the due date is 14 days from now.
-            dtp_HenkouYotei.Text = Format(DateAdd(DateInterval.Day, m_gBaseInfo.ClassRentalPeriod, Now), "yyyy/MM/dd")
+            dtp_HenkouYotei.Value = CDate(Format(DateAdd(DateInterval.Day, m_gBaseInfo.ClassRentalPeriod, Now), "yyyy/MM/dd"))
         Else
-            dtp_HenkouYotei.Text = Format(DateAdd(DateInterval.Day, m_gBaseInfo.gIndiviRentalPeriod.IndRenPer_S01, Now), "yyyy/MM/dd")
+            dtp_HenkouYotei.Value = CDate(Format(DateAdd(DateInterval.Day, m_gBaseInfo.gIndiviRentalPeriod.IndRenPer_S01, Now), "yyyy/MM/dd"))
         End If
 
         Call Color_Chenge()

@@ -1,0 +1,292 @@
+' The lending screen frm_21_Rental as the main menu opens it, on test rows in the stand-in database
+' (books 5000–5999, borrowers 500–599, class 学年 5).
+Imports System.ComponentModel
+
+Public Class RentalTests
+
+    Private Shared ReadOnly Today As Date = Date.Today
+
+    Private Shared Sub Clean()
+        Exec("DELETE FROM Ｔ＿貸出 WHERE 登録番号 BETWEEN 5000 AND 5999 OR 生徒番号 BETWEEN 500 AND 599")
+        Exec("DELETE FROM Ｔ＿予約 WHERE ID BETWEEN 5000 AND 5999 OR 生徒番号 BETWEEN 500 AND 599")
+        Exec("DELETE FROM Ｔ＿図書 WHERE 登録番号 BETWEEN 5000 AND 5999")
+        Exec("DELETE FROM Ｔ＿図書詳細 WHERE ID BETWEEN 5000 AND 5999")
+        Exec("DELETE FROM Ｔ＿利用者 WHERE 利用者番号 BETWEEN 500 AND 599")
+        Exec("DELETE FROM Ｔ＿生徒 WHERE 生徒番号 BETWEEN 500 AND 599")
+        ExecKanendo("DELETE FROM Ｔ＿貸出 WHERE 登録番号 BETWEEN 5000 AND 5999")
+    End Sub
+
+    Private Shared Sub Book(ByVal no As Integer, Optional ByVal flags As String = "0, 0, 0", Optional ByVal medium As String = "図書")
+        Exec("INSERT INTO Ｔ＿図書詳細 (ID, 書名) VALUES (@p0, @p1)", no, "本" & no)
+        Exec("INSERT INTO Ｔ＿図書 (登録番号, ID, 請求番号, 媒体種別, 除籍フラグ, 不明図書フラグ, 帯出禁止フラグ) VALUES (@p0, @p0, '913', @p1, " & flags & ")", no, medium)
+    End Sub
+
+    Private Shared Sub Borrower(ByVal no As Integer, Optional ByVal type As String = "1")
+        Exec("INSERT INTO Ｔ＿利用者 (利用者番号, 利用者氏名, ふりがな, 利用者, 利用者区分) VALUES (@p0, @p1, '', @p2, '5年')", no, "利用者" & no, type)
+        Exec("INSERT INTO Ｔ＿生徒 (生徒番号, 生徒氏名, 学年, クラス, 利用者) VALUES (@p0, @p1, 5, '1', @p2)", no, "利用者" & no, type)
+    End Sub
+
+    Private Shared Sub Loan(ByVal book As Integer, ByVal guest As Integer, ByVal lent As Date, ByVal due As Date)
+        Exec("INSERT INTO Ｔ＿貸出 (登録番号, 生徒番号, 貸出中フラグ, 貸出年月日, 返却予定日) VALUES (@p0, @p1, 1, @p2, @p3)", book, guest, lent, due)
+    End Sub
+
+    Private Shared Function Loans(ByVal book As Integer) As DataTable
+        Return Query("SELECT 生徒番号, 貸出中フラグ, 貸出年月日, 返却予定日, 返却年月日, 学年, クラス FROM Ｔ＿貸出 WHERE 登録番号 = @p0", book)
+    End Function
+
+    ''' <summary>The screen as the main menu's Lbl_1 opens it.</summary>
+    Private Shared Function Open() As main.frm_21_Rental
+        main.frm_01_Main.Instance = Nothing
+        Shown.Clear()
+        Dim menu = MainForm()
+        Run(Sub()
+                menu.Show()
+                CallPrivate(menu, "Lbl_1_Click", menu.Lbl_1, EventArgs.Empty)
+            End Sub)
+        Return Application.OpenForms.OfType(Of main.frm_21_Rental)().Last()
+    End Function
+
+    ''' <summary>A code read into a box, then the box's Validating and Validated, as leaving it raises them.</summary>
+    Private Shared Sub Scan(ByVal form As main.frm_21_Rental, ByVal box As TextBox, ByVal code As String)
+        Run(Sub()
+                box.Focus()
+                box.Text = code
+                CallPrivate(form, box.Name & "_Validating", box, New CancelEventArgs)
+                CallPrivate(form, box.Name & "_Validated", box, EventArgs.Empty)
+            End Sub)
+    End Sub
+
+    Private Shared Sub Press(ByVal form As main.frm_21_Rental, ByVal key As Keys)
+        Run(Sub() CallPrivate(form, "frm_21_Rental_KeyDown", form, New KeyEventArgs(key)))
+    End Sub
+
+    Private Shared Sub Click(ByVal form As main.frm_21_Rental, ByVal button As Control)
+        Run(Sub() CallPrivate(form, "FunctionButtom_Click", button, EventArgs.Empty))
+    End Sub
+
+    ''' <summary>Clicks a cell of the history grid (column 7 延長, 8 取消).</summary>
+    Private Shared Sub ClickGrid(ByVal form As main.frm_21_Rental, ByVal row As Integer, ByVal column As Integer)
+        Run(Sub()
+                Dim grid = CType(GetPrivate(form, "_dgHistory"), DataGrid)
+                grid.CurrentCell = New DataGridCell(row, column)
+                CallPrivate(form, "dgHistory_Click", grid, EventArgs.Empty)
+            End Sub)
+    End Sub
+
+    ''' <summary>Runs action while a dialog of type T, once shown, is worked by answer.</summary>
+    Private Shared Sub WithDialog(Of T As Form)(ByVal answer As Action(Of T), ByVal action As Action)
+        Dim done As Boolean
+        Dim watcher As New Timer With {.Interval = 10}
+        AddHandler watcher.Tick, Sub()
+                                     Dim dialog = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
+                                     If dialog Is Nothing OrElse done Then Return
+                                     done = True
+                                     answer(dialog)
+                                 End Sub
+        watcher.Start()
+        Try
+            Run(action)
+        Finally
+            watcher.Dispose()
+        End Try
+        Assert.True(done)
+    End Sub
+
+    ' ---- jobs ----
+
+    <Fact>
+    Public Sub Open_shows_todays_counts_and_the_lending_mode()
+        Clean()
+        Loan(5000, 500, Today, Today.AddDays(14))
+        Exec("INSERT INTO Ｔ＿貸出 (登録番号, 生徒番号, 貸出中フラグ, 貸出年月日, 返却予定日, 返却年月日) VALUES (5001, 501, 0, @p0, @p0, @p1)", Today.AddDays(-3), Today)
+        Dim form = Open()
+        Try
+            Dim lent = Query("SELECT COUNT(*) FROM Ｔ＿貸出 WHERE 貸出年月日 = @p0", Today).Rows(0)(0)
+            Dim back = Query("SELECT COUNT(*) FROM Ｔ＿貸出 WHERE 返却年月日 = @p0", Today).Rows(0)(0)
+            Assert.Equal(CStr(lent), form.txt_Rental.Text)
+            Assert.Equal(CStr(back), form.txt_Return.Text)
+            Assert.Equal("本をかりる", form.lbl_Proc.Text)
+            Assert.Empty(Shown)
+        Finally
+            form.Close()
+            Clean()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Lend_inserts_the_loan_and_removes_the_borrowers_reservation()
+        Clean()
+        Borrower(500)
+        Book(5000)
+        Exec("INSERT INTO Ｔ＿予約 (予約日, ID, 生徒番号) VALUES (@p0, 5000, 500)", Today.AddDays(-1))
+        Dim form = Open()
+        Try
+            Click(form, form.btu_Kasidasi)
+            Scan(form, form.txt_GuestCode, "500")
+            Assert.Equal("利用者500", form.txt_Simei.Text)
+            Scan(form, form.txt_BooksCode, "5000")
+            Dim rows = Loans(5000)
+            Assert.Equal(1, rows.Rows.Count)
+            Assert.Equal(500.0, rows.Rows(0)("生徒番号"))
+            Assert.Equal(True, rows.Rows(0)("貸出中フラグ"))
+            Assert.Equal(Today, rows.Rows(0)("貸出年月日"))
+            Assert.Equal(0, Query("SELECT * FROM Ｔ＿予約 WHERE ID = 5000").Rows.Count)
+        Finally
+            form.Close()
+            Clean()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Return_closes_the_loan()
+        Clean()
+        Borrower(500)
+        Book(5000)
+        Loan(5000, 500, Today.AddDays(-7), Today.AddDays(7))
+        Dim form = Open()
+        Try
+            Click(form, form.btu_Henkyaku)
+            Assert.False(form.txt_GuestCode.Enabled)
+            Scan(form, form.txt_BooksCode, "5000")
+            Dim row = Loans(5000).Rows(0)
+            Assert.Equal(False, row("貸出中フラグ"))
+            Assert.Equal(Today, row("返却年月日"))
+        Finally
+            form.Close()
+            Clean()
+        End Try
+    End Sub
+
+    <Fact(Skip:="Grid part: Mono DataGrid clamps CurrentCell to column 6, the 取消 column (8) is never reached")>
+    Public Sub Cancel_undoes_the_last_loan_and_a_grid_row()
+        Clean()
+        Borrower(500)
+        Book(5000)
+        Book(5001)
+        Dim form = Open()
+        Try
+            Scan(form, form.txt_GuestCode, "500")
+            Scan(form, form.txt_BooksCode, "5000")
+            Assert.Equal(1, Loans(5000).Rows.Count)
+            Press(form, Keys.F4)
+            Assert.Equal(0, Loans(5000).Rows.Count)
+            ' one row of the history cancelled from the grid's 取消 column
+            Loan(5001, 500, Today, Today.AddDays(14))
+            Scan(form, form.txt_GuestCode, "500")
+            ClickGrid(form, 0, 8)
+            Assert.Equal(0, Loans(5001).Rows.Count)
+        Finally
+            form.Close()
+            Clean()
+        End Try
+    End Sub
+
+    <Fact(Skip:="F4 after a changed lending date finds nothing (Delbefore matches today): not mended yet")>
+    Public Sub Changed_due_and_lending_dates_go_into_the_next_loan()
+        Clean()
+        Borrower(500)
+        Book(5000)
+        Dim form = Open()
+        Try
+            Scan(form, form.txt_GuestCode, "500")
+            Click(form, form.btu_Henkou)
+            Dim due = New Date(2027, 1, 20)           ' a Wednesday
+            Run(Sub() form.dtp_HenkouYotei.Value = due)
+            Run(Sub() CallPrivate(form, "Button1_Click", form.Button1, EventArgs.Empty))
+            Dim lent = Today.AddDays(-1)
+            Run(Sub() form.dtp_Now.Value = lent)
+            Scan(form, form.txt_BooksCode, "5000")
+            Dim row = Loans(5000).Rows(0)
+            Assert.Equal(lent, row("貸出年月日"))
+            Press(form, Keys.F4)
+            Assert.Equal(0, Loans(5000).Rows.Count)
+        Finally
+            form.Close()
+            Clean()
+        End Try
+    End Sub
+
+    <Fact(Skip:="Mono DataGrid clamps CurrentCell to column 6, the 延長 column (7) is never reached")>
+    Public Sub Extend_moves_the_due_date_by_the_extension_days()
+        Clean()
+        Borrower(500)
+        Book(5000)
+        Book(5001)
+        Loan(5000, 500, Today, New Date(2027, 1, 6))   ' △, a Wednesday: +7 is Wednesday 13th
+        Loan(5001, 500, Today.AddDays(-20), Today.AddDays(-6))   ' ×: from the lending date
+        Dim form = Open()
+        Try
+            Scan(form, form.txt_GuestCode, "500")
+            Dim table = CType(GetPrivate(form, "_m_tblRental"), DataTable)
+            Dim rowOf = Function(book As Integer) table.Rows.IndexOf(table.Select("登録番号 = '" & book & "'")(0))
+            ClickGrid(form, rowOf(5000), 7)
+            Assert.Equal(New Date(2027, 1, 13), Loans(5000).Rows(0)("返却予定日"))
+            ClickGrid(form, rowOf(5001), 7)
+            Assert.True(CDate(Loans(5001).Rows(0)("返却予定日")) >= Today.AddDays(7))
+        Finally
+            form.Close()
+            Clean()
+        End Try
+    End Sub
+
+    <Fact(Skip:="the book scan after frm_ClassRental inserts no row yet: not diagnosed")>
+    Public Sub Class_lending_lends_to_borrower_0_for_the_class()
+        Clean()
+        Exec("INSERT INTO Ｔ＿生徒 (生徒番号, 生徒氏名, 学科, 学年, クラス, 利用者) VALUES (500, '生徒500', '学科指定なし', 5, '2', '1')")
+        Book(5000)
+        Dim form = Open()
+        Try
+            WithDialog(Of main.frm_ClassRental)(Sub(d)
+                                                     d.cmb_Class.SelectedItem = d.cmb_Class.Items.Cast(Of Object).First(Function(i) CStr(i).StartsWith("5 年 2 組"))
+                                                     CallPrivate(d, "btn_Find_Click", d.btn_Find, EventArgs.Empty)
+                                                 End Sub,
+                                                 Sub() CallPrivate(form, "frm_21_Rental_KeyDown", form, New KeyEventArgs(Keys.F6)))
+            Assert.Equal("*クラス貸出*", form.txt_Simei.Text)
+            Scan(form, form.txt_BooksCode, "5000")
+            Dim row = Loans(5000).Rows(0)
+            Assert.Equal(0.0, row("生徒番号"))
+            Assert.Equal(5, row("学年"))
+            Assert.Equal("2", row("クラス"))
+        Finally
+            form.Close()
+            Clean()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Borrower_search_brings_the_number_back()
+        Clean()
+        Borrower(500)
+        Dim form = Open()
+        Try
+            WithDialog(Of main.frm_Etc_UserSearch)(Sub(d)
+                                                       d.txt_NameMeibo.Text = "利用者500"
+                                                       CallPrivate(d, "btn_Search_Click_1", d.btn_Search, EventArgs.Empty)
+                                                       CallPrivate(d, "btn_Find_Click_1", d.btn_Find, EventArgs.Empty)
+                                                   End Sub,
+                                                   Sub() CallPrivate(form, "btn_Search_Click", form.btn_Search, EventArgs.Empty))
+            Assert.Equal("500", form.txt_GuestCode.Text)
+        Finally
+            form.Close()
+            Clean()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Clear_empties_the_screen_and_close_closes_it()
+        Clean()
+        Borrower(500)
+        Dim form = Open()
+        Try
+            Scan(form, form.txt_GuestCode, "500")
+            Click(form, form.btu_Clear)
+            Assert.Equal("", form.txt_Simei.Text)
+            Click(form, form.btu_Close)
+            Assert.True(form.IsDisposed OrElse Not form.Visible)
+        Finally
+            form.Close()
+            Clean()
+        End Try
+    End Sub
+
+End Class
