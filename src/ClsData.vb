@@ -390,7 +390,7 @@ Public Class DataGridImageTextBoxColumn
 
         '描画しようとしているセルの値は、描画するべき画像を示す文字列です
         Try
-            Dim bmp As New System.Drawing.Bitmap(path)
+            Dim bmp As New System.Drawing.Bitmap(path.Replace("\", "/"))
 
             g.DrawImage(bmp, bounds)
         Catch ex As System.Exception

@@ -398,7 +398,8 @@ Partial Public Class Form1
 			cnCopy.Dispose()
 		End Try
 
-		' DataBind
+		' DataBind (Mono's grid rebuilds its rows only for a new binding, so the old one is let go first)
+		Grid_Search.DataSource = Nothing
 		Grid_Search.SetDataBinding(dtSet, "検索")
 
 		Label7.Visible = True

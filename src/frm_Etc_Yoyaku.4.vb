@@ -235,8 +235,8 @@ Partial Public Class frm_Etc_Yoyaku
     RowStyle.AllowSorting = False
 
     ' Columns are built only once, so later calls from Load and the txt_BookID setter keep the
-    ' loaded rows. The table style is added on every call, and TableStyles(0) below always refers
-    ' to the first one added.
+    ' loaded rows. The table style is added on the first call only, and TableStyles(0) below refers
+    ' to it.
     If tblYoyaku.Columns.Count = 0 Then
 
       tblYoyaku.Clear()
@@ -320,7 +320,7 @@ Partial Public Class frm_Etc_Yoyaku
     RowStyle.AlternatingBackColor = Color.Lavender
     RowStyle.GridLineColor = Color.SlateGray
 
-    Grid_Yoyaku.TableStyles.Add(RowStyle)
+    If Grid_Yoyaku.TableStyles.Count = 0 Then Grid_Yoyaku.TableStyles.Add(RowStyle) 'Mono refuses a second style with the same (empty) MappingName
     Grid_Yoyaku.DataSource = tblYoyaku
     Grid_Yoyaku.CaptionVisible = True
     Grid_Yoyaku.ParentRowsVisible = False
