@@ -620,9 +620,9 @@ Public Class frm_Etc_SoundPlay
         wkDomDoc.LoadXml(wkDoc)
 
         Try
-            ' Windows paths ignore case, so "\wave\" here is the same file that GetConfigData
-            ' loads from "\Wave\".
-            wkDomDoc.Save(Application.StartupPath & "\wave\WaveHensyu.xml")
+            ' The folder is spelt as GetConfigData loads it ("\Wave\"): paths are case-sensitive
+            ' under Mono.
+            wkDomDoc.Save(Application.StartupPath & "\Wave\WaveHensyu.xml")
             wkDomDoc = Nothing
         Catch wkException As Exception
             MessageBox.Show(wkException.Message)
@@ -781,6 +781,12 @@ Public Class frm_Etc_SoundPlay
         ' Play returns at once and plays in the background, so the player is kept in a field until
         ' the next call stops it.
         player.Play()
+    End Sub
+
+    Private Sub frm_Etc_SoundPlay_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        ' Without a sound device, Mono's SoundPlayer.Play never finishes (its worker loops until
+        ' Stop), so the last sound tried is stopped when the form closes.
+        StopSound()
     End Sub
 
     Private Sub StopSound()

@@ -84,7 +84,9 @@ Public Class frm_05_Map
         CreateNo()          '登録番号クリア処理
         Local_Msg_Set()
 
-        PB_Map.Image = Image.FromFile(Application.StartupPath & "\Bitmap\map_1024.bmp") '1004
+        ' Image paths use "/": GDI+ under Mono (libgdiplus) does not read "\" as a separator, and
+        ' Windows takes either.
+        PB_Map.Image = Image.FromFile((Application.StartupPath & "\Bitmap\map_1024.bmp").Replace("\", "/")) '1004
 
         ' The points must be loaded before any lookup, since Set_Map reads LOCAL_POINT.
         GetPointData()                                 '座標データー
@@ -140,7 +142,7 @@ Public Class frm_05_Map
             PB_Map.Image.Dispose()
             PB_Map.Image = Nothing
         End If
-        PB_Map.Image = Image.FromFile(Application.StartupPath & "\Bitmap\map_1024.bmp")
+        PB_Map.Image = Image.FromFile((Application.StartupPath & "\Bitmap\map_1024.bmp").Replace("\", "/"))
     End Sub
 
     Private Sub txt_No_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txt_No.KeyPress
@@ -447,11 +449,11 @@ Public Class frm_05_Map
 
         ' A finished lap starts the five flashing pictures (see Timer1_Tick) and the sound.
         If Val(WK_Kaisu) >= 1 Then
-            PB_1.Image = Image.FromFile(Application.StartupPath & "\images\Ok_Chr1.jpg")
-            PB_2.Image = Image.FromFile(Application.StartupPath & "\images\Ok_Chr2.jpg")
-            PB_3.Image = Image.FromFile(Application.StartupPath & "\images\Ok_Chr2.jpg")
-            PB_4.Image = Image.FromFile(Application.StartupPath & "\images\Ok_Chr2.jpg")
-            PB_5.Image = Image.FromFile(Application.StartupPath & "\images\Ok_Chr2.jpg")
+            PB_1.Image = Image.FromFile((Application.StartupPath & "\images\Ok_Chr1.jpg").Replace("\", "/"))
+            PB_2.Image = Image.FromFile((Application.StartupPath & "\images\Ok_Chr2.jpg").Replace("\", "/"))
+            PB_3.Image = Image.FromFile((Application.StartupPath & "\images\Ok_Chr2.jpg").Replace("\", "/"))
+            PB_4.Image = Image.FromFile((Application.StartupPath & "\images\Ok_Chr2.jpg").Replace("\", "/"))
+            PB_5.Image = Image.FromFile((Application.StartupPath & "\images\Ok_Chr2.jpg").Replace("\", "/"))
             Timer1.Interval = 500
             Timer1.Enabled = True
             PB_1.Visible = True
@@ -1153,7 +1155,7 @@ Public Class frm_05_Map
         objDoc.LoadXml(XMLData)
 
         Try
-            objDoc.Save(Application.StartupPath & "\Database\Map_Print.xml ")
+            objDoc.Save(Application.StartupPath & "\Database\Map_Print.xml")
         Catch e1
             Console.WriteLine(e1.Message)
         End Try
@@ -1188,7 +1190,7 @@ Public Class frm_05_Map
             PB_Map.Image.Dispose()
             PB_Map.Image = Nothing
         End If
-        PB_Map.Image = Image.FromFile(Application.StartupPath & "\Bitmap\map_1024.bmp")
+        PB_Map.Image = Image.FromFile((Application.StartupPath & "\Bitmap\map_1024.bmp").Replace("\", "/"))
     End Sub
 
     ''' <summary>

@@ -35,7 +35,7 @@ Public Class frm_05_Map_Print1
 
         ' The path is built from the program folder, not the working directory; a missing file
         ' throws here.
-        xmlDoc.Load(Application.StartupPath & "\Database\Map_Print.xml ")             'ﾁｬﾌﾟﾀｰ選択ファイル
+        xmlDoc.Load(Application.StartupPath & "\Database\Map_Print.xml")             'ﾁｬﾌﾟﾀｰ選択ファイル
 
         '読み込んだ設定ファイルのDOMTree形式の読込み
         Dim root As XmlNodeList = xmlDoc.SelectNodes("/MAP")

@@ -260,7 +260,6 @@ Public Class frm_22_Rireki
     ''' </summary>
     Private Sub CreateStyle()
         Dim tableStyle1 As New System.Windows.Forms.DataGridTableStyle
-        DG_Rireki.TableStyles.Add(tableStyle1)  '常に呼ぶようにする
         tableStyle1.PreferredRowHeight = 24
         tableStyle1.RowHeadersVisible = True
 
@@ -396,7 +395,6 @@ Public Class frm_22_Rireki
     ''' </summary>
     Private Sub CreateStyle_2()
         Dim tableStyle1 As New System.Windows.Forms.DataGridTableStyle
-        DG_Rireki.TableStyles.Add(tableStyle1)  '常に呼ぶようにする
         tableStyle1.PreferredRowHeight = 24
         tableStyle1.RowHeadersVisible = True
 
