@@ -267,6 +267,8 @@ Partial Public Class frm_21_Rental
         If m_ClsSerchCute.GetRecCount_OthersGestsNo > 0 Then
             Me.m_bOthersGuestNo1 = True
         End If
+        ' The sounds chosen in the sound settings; CreateNo2 keeps them where Ｔ＿基本情報 names none.
+        Call Me.GetConfigData()
         Call Me.CreateNo2()
         Call Me.clsInitialization()
         ' Conn is called a second time after CreateNo2 and clsInitialization. It receives whatever

@@ -236,7 +236,6 @@ Public Class RecordsMapTests
             Assert.Empty(Shown)
 
             Dim rental As New main.frm_21_Rental(GetPrivate(MainForm(), "m_gBaseInfo"))
-            CallPrivate(rental, "GetConfigData")
             Assert.Equal("sp_jingle02.wav sp_onepoint01.wav sp_onepoint02.wav",
                          GetPrivate(rental, "WAV1") & " " & GetPrivate(rental, "WAV2") & " " & GetPrivate(rental, "WAV3"))
             rental.Dispose()
