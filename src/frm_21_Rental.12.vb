@@ -203,7 +203,8 @@ Partial Public Class frm_21_Rental
         thrdelYoyaku.Start()
         thrdelYoyaku.Join()
 
-        m_strBeforeSyoribi = Format(Now(), "yyyy/MM/dd")
+        m_strBeforeSyoribi = Format(CDate(Nitiji_K), "yyyy/MM/dd")   ' the lending date the loan was stored with
+        TC = 0   ' this loan can be undone again (Kanendo_Henkyaku set 1)
         m_strBeforeSyori = lbl_Proc.Text
 
         ' Counts show thousands separators, e.g. 1234 as "1,234".
@@ -419,7 +420,8 @@ Partial Public Class frm_21_Rental
         tmpStart = Environment.TickCount
 
         'ここのWhere識に今日の日付があるのでその変わり目に目印（貸出回数、返却回数クリア未動作の為）
-        m_strBeforeSyoribi = Format(Now(), "yyyy/MM/dd")
+        m_strBeforeSyoribi = Format(CDate(Nitiji_K), "yyyy/MM/dd")   ' the lending date the loan was stored with
+        TC = 0   ' this loan can be undone again (Kanendo_Henkyaku set 1)
 
         '処理時間計測
         Debug.WriteLine("Rental_Insert 2：" & (System.Environment.TickCount - tmpStart).ToString & "ミリ秒")

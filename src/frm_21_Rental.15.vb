@@ -558,6 +558,7 @@ Partial Public Class frm_21_Rental
             m_strBeforeGuest = txt_GuestCode.Text
             m_strBeforeSyoribi = Format(Now(), "yyyy/MM/dd")
             m_strBeforeSyori = lbl_Proc.Text
+            TC = 0   ' this return can be undone again (Kanendo_Henkyaku set 1)
 
             System.Diagnostics.Debug.WriteLine("DataSetHenkyaku2" & " ：" & ((Environment.TickCount - iStartTime).ToString()) & "ミリ秒")
             iStartTime = Environment.TickCount

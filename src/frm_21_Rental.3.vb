@@ -344,6 +344,9 @@ Partial Public Class frm_21_Rental
         Me.dgHistory.PreferredRowHeight = 15
         dgHistory.CaptionVisible = True
         dgHistory.ReadOnly = True
+        ' No new-row slot in the read-only history: Mono's DataGrid would try to edit it when an
+        ' empty grid gets the focus, and throw.
+        m_tblRental.DefaultView.AllowNew = False
 
         dgHistory.DataSource = m_tblRental
     End Function

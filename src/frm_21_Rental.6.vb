@@ -249,8 +249,9 @@ Partial Public Class frm_21_Rental
 
         If IsNumeric(txt_GuestCode.Text.Trim()) = True Then
             ' A borrower number that parses as zero (for example "0" or "000") is cleared, and
-            ' validation is cancelled so focus stays in the field.
-            If CDbl(txt_GuestCode.Text.Trim()) = 0 Then
+            ' validation is cancelled so focus stays in the field; the "0" that class lending
+            ' (Update1) puts there is kept for GetStudentInfo's class branch.
+            If CDbl(txt_GuestCode.Text.Trim()) = 0 And txt_Simei.Text <> "*クラス貸出*" Then
                 txt_GuestCode.Text = ""
                 m_tblRental.Rows.Clear()
                 Me.dgHistory.DataSource = m_tblRental
