@@ -87,7 +87,7 @@ Partial Public Class frm_21_Rental
     ''' <summary>
     ''' Upper bound 33 gives 34 message slots, indices 0 to 33.
     ''' </summary>
-    Private m_LOCAL_MSG(33) As String
+    Friend m_LOCAL_MSG(33) As String
     Private Flg_Cancel As Integer
     Private Flg_YmdRep As Integer                           '貸出最終日
     Private Flg_Yayakumei As String                         '枠外の予約席名

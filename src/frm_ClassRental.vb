@@ -172,11 +172,11 @@ Public Class frm_ClassRental
                 '貸出・返却モードの設定
                 If txt_BarCode.Text = "F000000001" Then
                     frm_21_Rental.frm_21_RentalInstance.Cls = 1
-                    frm_21_Rental.frm_21_RentalInstance.lbl_Proc.Text = "貸出中"
+                    frm_21_Rental.frm_21_RentalInstance.lbl_Proc.Text = frm_21_Rental.frm_21_RentalInstance.m_LOCAL_MSG(10)
                     Me.Close()
                 ElseIf txt_BarCode.Text = "F000000002" Then
                     frm_21_Rental.frm_21_RentalInstance.Cls = 0
-                    frm_21_Rental.frm_21_RentalInstance.lbl_Proc.Text = "返却中"
+                    frm_21_Rental.frm_21_RentalInstance.lbl_Proc.Text = frm_21_Rental.frm_21_RentalInstance.m_LOCAL_MSG(11)
                     Me.Close()
                 End If
                 ' A 10-character code matching neither mode code is swallowed with no effect.

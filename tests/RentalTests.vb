@@ -282,6 +282,28 @@ Public Class RentalTests
     End Sub
 
     <Fact>
+    Public Sub Class_lending_dialogs_return_barcode_puts_the_screen_in_return_mode()
+        Clean()
+        Borrower(500)
+        Book(5000)
+        Loan(5000, 500, Today, Today.AddDays(7))
+        Dim form = Open()
+        Try
+            WithDialog(Of main.frm_ClassRental)(Sub(d)
+                                                     d.txt_BarCode.Text = "F000000002"
+                                                     CallPrivate(d, "frm_ClassRental_KeyPress", d, New KeyPressEventArgs(ChrW(13)))
+                                                 End Sub,
+                                                 Sub() CallPrivate(form, "frm_21_Rental_KeyDown", form, New KeyEventArgs(Keys.F6)))
+            Assert.Equal("本をかえす", form.lbl_Proc.Text)
+            Scan(form, form.txt_BooksCode, "5000")
+            Assert.Equal(False, Loans(5000).Rows(0)("貸出中フラグ"))
+        Finally
+            form.Close()
+            Clean()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Single_box_lends_and_returns()
         Clean()
         Borrower(500)
