@@ -5,4 +5,6 @@ set -eu
 cd "$(dirname "$0")"
 . stubs/env.sh
 dotnet build src/main.vbproj -nologo -v q
-exec mono src/bin/Debug/net48/main.exe
+# In its own folder, as Windows starts it (frm_14_Search reads its sort file from there).
+cd src/bin/Debug/net48
+exec mono main.exe

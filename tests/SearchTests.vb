@@ -152,6 +152,24 @@ Public Class SearchTests
     End Sub
 
     <Fact>
+    Public Sub Librarian_search_follows_its_sort_file()
+        Dim form As main.frm_14_Search = Nothing
+        Dim sortFile As String = ""
+        Try
+            form = OpenSearch(Of main.frm_14_Search)(Seed(1))
+            sortFile = CStr(GetPrivate(form, "KensakuFILENAME"))
+            File.WriteAllText(sortFile, "<Narabikae><Personal1>著者名かな</Personal1></Narabikae>")
+            Condition(form, 1, "書名ヨミ", "ぬらり")
+            Run(Sub() CallPrivate(form, "but_search_Click", form.but_search, EventArgs.Empty))
+            Assert.Equal({6002, 6001}, Rows(form, 6).Select(Function(r) CInt(r(6))))
+        Finally
+            If sortFile <> "" Then File.Delete(sortFile)
+            If form IsNot Nothing AndAlso Not form.IsDisposed Then form.Close()
+            Clean()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Reserving_from_the_grid_adds_the_reservation_and_lists_it()
         Dim search As main.Form1 = Nothing
         Try
