@@ -72,7 +72,7 @@ Partial Public Class frm_21_Rental
             'SQL発行
             m_Sql.ExecuteNonQuery()
 
-            If m_strBeforeSyori = "貸出" Then
+            If m_strBeforeSyori = "貸出" Or m_strBeforeSyori = "本をかりる" Then
                 Mssage.Text = m_strBeforeSimei & "さんの貸出を取り消しました。"
             Else
                 Mssage.Text = m_strBeforeSimei & "さんの返却を取り消しました。"

@@ -347,6 +347,9 @@ Partial Public Class frm_21_Rental
         ' No new-row slot in the read-only history: Mono's DataGrid would try to edit it when an
         ' empty grid gets the focus, and throw.
         m_tblRental.DefaultView.AllowNew = False
+        ' Out of the tab order: under Mono, Enter after a scan would move into the grid, and its
+        ' next key throws in DataGrid.
+        dgHistory.TabStop = False
 
         dgHistory.DataSource = m_tblRental
     End Function

@@ -575,7 +575,9 @@ Partial Public Class frm_21_Rental
             '全半実行
             txt_AllCode.Focus()
         Else
-
+            ' Through the borrower box, as btn_Search2_Click does: leaving it looks the borrower up
+            ' (the click moved the focus to this button).
+            txt_GuestCode.Focus()
             txt_BooksCode.Focus()    '資料番号にフォーカス
 
         End If

@@ -397,7 +397,7 @@ Partial Public Class frm_21_Rental
                         Else
                             dgHistory.DataSource = m_tblRental
                             dgHistory.Select(dgHistory.CurrentCell.RowNumber)
-                            dgHistory.CurrentCell = New DataGridCell(dgHistory.CurrentCell.RowNumber, dgHistory.CurrentCell.ColumnNumber)
+                            ' No CurrentCell set here: under Mono it starts an edit that takes the next scan.
                             dgHistory.CaptionText = "※返却処理済貸出データは40件のみ表示されます。"
                         End If
 

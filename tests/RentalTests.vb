@@ -138,23 +138,27 @@ Public Class RentalTests
     End Sub
 
     <Fact>
-    Public Sub Lend_inserts_the_loan_and_removes_the_borrowers_reservation()
+    Public Sub Lend_by_keyboard_two_loans_in_a_row_then_F4_undoes_the_last()
         Clean()
         Borrower(500)
         Book(5000)
+        Book(5001)
         Exec("INSERT INTO Ｔ＿予約 (予約日, ID, 生徒番号) VALUES (@p0, 5000, 500)", Today.AddDays(-1))
         Dim form = Open()
         Try
-            Click(form, form.btu_Kasidasi)
-            Scan(form, form.txt_GuestCode, "500")
-            Assert.Equal("利用者500", form.txt_Simei.Text)
-            Scan(form, form.txt_BooksCode, "5000")
+            ' each code and Enter, as a barcode reader sends them; the screen lets the borrower go after each loan
+            Type(form, "500", "5000", "500", "5001")
             Dim rows = Loans(5000)
-            Assert.Equal(1, rows.Rows.Count)
             Assert.Equal(500.0, rows.Rows(0)("生徒番号"))
             Assert.Equal(True, rows.Rows(0)("貸出中フラグ"))
             Assert.Equal(Today, rows.Rows(0)("貸出年月日"))
+            Assert.Equal(1, Loans(5001).Rows.Count)
             Assert.Equal(0, Query("SELECT * FROM Ｔ＿予約 WHERE ID = 5000").Rows.Count)
+            Assert.Equal("本5001", form.lbl_siryoumei.Text)
+            Assert.Equal(2, CType(GetPrivate(form, "_m_tblRental"), DataTable).Rows.Count)
+            Key(form, "F4")
+            Assert.Equal("利用者500さんの貸出を取り消しました。", form.Mssage.Text)
+            Assert.Equal(0, Loans(5001).Rows.Count)
         Finally
             form.Close()
             Clean()
@@ -262,6 +266,7 @@ Public Class RentalTests
         Clean()
         Exec("INSERT INTO Ｔ＿生徒 (生徒番号, 生徒氏名, 学科, 学年, クラス, 利用者) VALUES (500, '生徒500', '学科指定なし', 5, '2', '1')")
         Book(5000)
+        Book(5001)
         Dim form = Open()
         Try
             WithDialog(Of main.frm_ClassRental)(Sub(d)
@@ -270,11 +275,13 @@ Public Class RentalTests
                                                  End Sub,
                                                  Sub() CallPrivate(form, "frm_21_Rental_KeyDown", form, New KeyEventArgs(Keys.F6)))
             Assert.Equal("*クラス貸出*", form.txt_Simei.Text)
-            Scan(form, form.txt_BooksCode, "5000")
-            Dim row = Loans(5000).Rows(0)
-            Assert.Equal(0.0, row("生徒番号"))
-            Assert.Equal(5, row("学年"))
-            Assert.Equal("2", row("クラス"))
+            Type(form, "5000", "5001")
+            For Each no In {5000, 5001}
+                Dim row = Loans(no).Rows(0)
+                Assert.Equal(0.0, row("生徒番号"))
+                Assert.Equal(5, row("学年"))
+                Assert.Equal("2", row("クラス"))
+            Next
         Finally
             form.Close()
             Clean()
@@ -462,7 +469,7 @@ Public Class RentalTests
     End Sub
 
     <Fact>
-    Public Sub Borrower_search_brings_the_number_back()
+    Public Sub Borrower_search_brings_the_number_back_and_looks_it_up()
         Clean()
         Borrower(500)
         Dim form = Open()
@@ -472,8 +479,13 @@ Public Class RentalTests
                                                        CallPrivate(d, "btn_Search_Click_1", d.btn_Search, EventArgs.Empty)
                                                        CallPrivate(d, "btn_Find_Click_1", d.btn_Find, EventArgs.Empty)
                                                    End Sub,
-                                                   Sub() CallPrivate(form, "btn_Search_Click", form.btn_Search, EventArgs.Empty))
+                                                   Sub()
+                                                       form.btn_Search.Focus()   ' as the click does
+                                                       form.btn_Search.PerformClick()
+                                                   End Sub)
             Assert.Equal("500", form.txt_GuestCode.Text)
+            Assert.Equal("利用者500", form.txt_Simei.Text)      ' looked up
+            Assert.Equal("0", form.txt_KojinKasidasi.Text)
         Finally
             form.Close()
             Clean()

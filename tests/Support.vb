@@ -87,6 +87,37 @@ Public Module Support
         Return Shown.Any(Function(s) words.All(Function(w) s.Contains(w)))
     End Function
 
+    ''' <summary>
+    ''' Codes typed on the keyboard into form's focused control, each followed by Enter, as a
+    ''' barcode reader sends them: real X key events (xdotool), so the program's own focus moves
+    ''' and key handling take them.
+    ''' </summary>
+    Public Sub Type(ByVal form As Form, ByVal ParamArray codes() As String)
+        Xdotool(form, codes.SelectMany(Function(code) {"type " & code, "key Return"}).ToArray())
+    End Sub
+
+    ''' <summary>One key pressed on the keyboard (an X key name: F4, Escape).</summary>
+    Public Sub Key(ByVal form As Form, ByVal name As String)
+        Xdotool(form, "key " & name)
+    End Sub
+
+    ''' <summary>Gives form the X input focus, as a click does, then runs each xdotool command.</summary>
+    Private Sub Xdotool(ByVal form As Form, ByVal ParamArray commands() As String)
+        Run(Sub()
+                For Each arguments In {"windowfocus --sync " & form.Handle.ToString()}.Concat(commands)
+                    Using tool = Diagnostics.Process.Start("xdotool", arguments)
+                        While Not tool.HasExited
+                            Application.DoEvents()
+                        End While
+                    End Using
+                    For i = 1 To 20                          ' the events it sent, and what they start
+                        Application.DoEvents()
+                        Threading.Thread.Sleep(10)
+                    Next
+                Next
+            End Sub)
+    End Sub
+
     ''' <summary>Runs one statement on the main catalog with values as @p0, @p1, …</summary>
     Public Sub Exec(ByVal sql As String, ByVal ParamArray values() As Object)
         MainForm()
