@@ -378,6 +378,7 @@ Partial Public Class Form1
 			sb = sb & sc
 
 			DAhan = New System.Data.SqlClient.SqlDataAdapter(sb, DatH)
+			Grid_Search.DataSource = Nothing	' unbound for the Fill: under Mono a bound grid keeps a stale row list and stops taking clicks
 			DAhan.Fill(dtSet, "検索")
 
 			tblSearch = dtSet.Tables("検索")
@@ -398,8 +399,7 @@ Partial Public Class Form1
 			cnCopy.Dispose()
 		End Try
 
-		' DataBind (Mono's grid rebuilds its rows only for a new binding, so the old one is let go first)
-		Grid_Search.DataSource = Nothing
+		' DataBind
 		Grid_Search.SetDataBinding(dtSet, "検索")
 
 		Label7.Visible = True

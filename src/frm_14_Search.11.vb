@@ -68,20 +68,11 @@ Partial Public Class frm_14_Search
     End Sub
 
     'リターンキーならタブキーと同じくフォーカスを次へ移す
+    ' The item combos included: a KeyDown that moved too would move twice under Mono (it raises this KeyPress anyway).
     Private Sub frm_14_Search_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
         If e.KeyChar = ControlChars.Cr Then
             Me.SelectNextControl(Me.ActiveControl, True, True, True, True)
             e.Handled = True
-        End If
-    End Sub
-
-    ''' <summary>
-    ''' Enter moves on from a combo; SuppressKeyPress keeps the form's KeyPress from moving again.
-    ''' </summary>
-    Private Sub cob_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cob_item1.KeyDown, cob_item2.KeyDown, cob_item3.KeyDown, cob_start1.KeyDown, cob_start2.KeyDown, cob_start3.KeyDown
-        If e.KeyCode = Keys.Enter Then
-            Me.SelectNextControl(Me.ActiveControl, True, True, True, True)
-            e.SuppressKeyPress = True
         End If
     End Sub
 

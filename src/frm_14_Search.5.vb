@@ -219,6 +219,7 @@ Partial Public Class frm_14_Search
 
             dad = New SqlClient.SqlDataAdapter(strSQL, cnn)
 
+            Grid_Search.DataSource = Nothing     ' unbound for the Fill: under Mono a bound grid keeps a stale row list and stops taking clicks
             dad.Fill(dtSet, "検索")
             tblSearch = dtSet.Tables("検索")
 

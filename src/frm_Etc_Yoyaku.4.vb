@@ -249,13 +249,14 @@ Partial Public Class frm_Etc_Yoyaku
       tblYoyaku.Columns.Add(New DataColumn("生徒番号", GetType(String)))
       tblYoyaku.Columns.Add(New DataColumn("生徒氏名", GetType(String)))
       tblYoyaku.Columns.Add(New DataColumn("学科", GetType(String)))
-      tblYoyaku.Columns.Add(New DataColumn("学年", GetType(String)))
-      tblYoyaku.Columns.Add(New DataColumn("クラス", GetType(String)))
-      tblYoyaku.Columns.Add(New DataColumn("出席番号", GetType(String)))
       tblYoyaku.Columns.Add(New DataColumn("取消", GetType(String)))
       tblYoyaku.Columns.Add(New DataColumn("印刷済フラグ", GetType(Boolean)))
       tblYoyaku.Columns.Add(New DataColumn("ふりがな", GetType(String)))
       tblYoyaku.Columns.Add(New DataColumn("性別", GetType(String)))
+      ' Last, after the twelve columns that Rows.Add fills by position (取消 gets Delete.jpg).
+      tblYoyaku.Columns.Add(New DataColumn("学年", GetType(String)))
+      tblYoyaku.Columns.Add(New DataColumn("クラス", GetType(String)))
+      tblYoyaku.Columns.Add(New DataColumn("出席番号", GetType(String)))
 
     End If
 
@@ -316,6 +317,14 @@ Partial Public Class frm_Etc_Yoyaku
     adr1_col.TextBox.Font = Grid_Yoyaku.Font
     adr1_col.ReadOnly = True
     RowStyle.GridColumnStyles.Add(adr1_col)
+
+    '取消 (the Delete.jpg image; a click on it releases the reservation)
+    Dim Cancel_Col As New DataGridImageTextBoxColumn()
+    Cancel_Col.HeaderText = "取消"
+    Cancel_Col.MappingName = "取消"
+    Cancel_Col.Width = 40
+    Cancel_Col.Alignment = HorizontalAlignment.Center
+    RowStyle.GridColumnStyles.Add(Cancel_Col)
 
     RowStyle.AlternatingBackColor = Color.Lavender
     RowStyle.GridLineColor = Color.SlateGray
@@ -514,6 +523,7 @@ Partial Public Class frm_Etc_Yoyaku
     Dim strSQL As String
     '2017.03.19 自動処理の対応
     tblYoyaku.Rows.Clear()
+    Grid_Yoyaku.DataSource = Nothing   ' unbound while refilled: under Mono a bound grid keeps a stale row list and stops taking clicks
 
     ' With Flg_Yayakumei "1" the name, department, reading and gender come back as fixed
     ' asterisks, so names stay hidden in the grid. The reservation date, book and user number are
@@ -707,6 +717,7 @@ Partial Public Class frm_Etc_Yoyaku
       If Not (oConn Is Nothing) Then
         oConn.Close()
       End If
+      Grid_Yoyaku.DataSource = tblYoyaku
     End Try
   End Sub
 

@@ -464,9 +464,9 @@ Partial Public Class frm_Etc_Yoyaku
 
         End If
 
-        ' Column positions are counted back from the end of tblYoyaku, so adding or removing a
-        ' column changes which cell starts a cancel and which row values are read below.
-        If Grid_Yoyaku.CurrentCell.ColumnNumber = tblYoyaku.Columns.Count - 5 Then
+        ' The cancel cell is the grid's 取消 column. The row values below are read by position from
+        ' the end of tblYoyaku, so adding or removing a table column changes them.
+        If Grid_Yoyaku.TableStyles(0).GridColumnStyles(Grid_Yoyaku.CurrentCell.ColumnNumber).MappingName = "取消" Then
 
             Dim YoyakuBangou As Integer
             Dim SeitoNo As Double

@@ -109,6 +109,33 @@ Public Class SearchTests
     End Sub
 
     <Fact>
+    Public Sub Class_mode_list_answers_reserve_and_detail_clicks_after_every_search_and_a_re_sort()
+        Dim form As main.Form1 = Nothing
+        Try
+            form = OpenSearch(Of main.Form1)(Seed(0))
+            CallPrivate(form, "txt_Syomei_GotFocus", form.txt_Syomei, EventArgs.Empty)
+            Press(form, "ぬらり")
+            For Each again In {"search 1", "search 2", "search 3", "re-sort"}
+                If again.StartsWith("search") Then
+                    Run(Sub() form.but_search.PerformClick())
+                Else
+                    form.cob_Narabi1.Text = "かいたひと"
+                    Run(Sub() CallPrivate(form, "but_Decision_Click", form.but_Decision, EventArgs.Empty))
+                End If
+                Dim index = CType(Member(form, "tblSearch"), DataTable).Rows.IndexOf(Rows(form, 5).First(Function(r) CInt(r(5)) = 6001))
+                Shown.Clear()
+                ClickCell(form.Grid_Search, index, 4)       'よやく
+                ClickCell(form.Grid_Search, index, 5)       'ないよう
+                Assert.True(WasShown("frm_Etc_Yoyaku"), again)
+                Assert.True(WasShown("frm_Etc_BookID_Detail3"), again)
+            Next
+        Finally
+            If form IsNot Nothing Then form.Close()
+            Clean()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Choosing_the_order_saves_the_sort_file_and_the_next_search_follows_it()
         Dim form As main.Form1 = Nothing
         Dim file = Path.Combine(Application.StartupPath, "Database", "NarabikaeKensaku.xml")
@@ -152,6 +179,47 @@ Public Class SearchTests
     End Sub
 
     <Fact>
+    Public Sub Librarian_list_answers_reserve_and_detail_clicks_after_every_search()
+        Dim form As main.frm_14_Search = Nothing
+        Try
+            form = OpenSearch(Of main.frm_14_Search)(Seed(1))
+            Condition(form, 1, "書名ヨミ", "ぬらり")
+            For Each again In {"search 1", "search 2", "search 3"}
+                Search14(form)
+                Dim index = CType(Member(form, "tblSearch"), DataTable).Rows.IndexOf(Rows(form, 6).First(Function(r) CInt(r(6)) = 6001))
+                Shown.Clear()
+                ClickCell(form.Grid_Search, index, 4)       '予約
+                ClickCell(form.Grid_Search, index, 5)       '詳細
+                Assert.True(WasShown("frm_Etc_Yoyaku"), again)
+                Assert.True(WasShown("frm_Etc_BookID_Detail"), again)
+            Next
+        Finally
+            If form IsNot Nothing AndAlso Not form.IsDisposed Then form.Close()
+            Clean()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Librarian_Enter_in_an_item_combo_moves_to_its_condition_box()
+        Dim form As main.frm_14_Search = Nothing
+        Try
+            form = OpenSearch(Of main.frm_14_Search)(Seed(1))
+            For n = 1 To 3
+                Dim combo = CType(Member(form, "cob_item" & n), ComboBox)
+                Run(Sub()
+                        combo.SelectedItem = "書名"
+                        combo.Focus()
+                    End Sub)
+                Key(form, "Return")
+                Assert.Equal("txt_start" & n, form.ActiveControl.Name)
+            Next
+        Finally
+            If form IsNot Nothing AndAlso Not form.IsDisposed Then form.Close()
+            Clean()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Librarian_search_follows_its_sort_file()
         Dim form As main.frm_14_Search = Nothing
         Dim sortFile As String = ""
@@ -170,7 +238,7 @@ Public Class SearchTests
     End Sub
 
     <Fact>
-    Public Sub Reserving_from_the_grid_adds_the_reservation_and_lists_it()
+    Public Sub Reserving_from_the_grid_adds_the_reservation_lists_it_and_its_cell_releases_it()
         Dim search As main.Form1 = Nothing
         Try
             search = OpenSearch(Of main.Form1)(Seed(0))
@@ -193,6 +261,12 @@ Public Class SearchTests
             Assert.Equal(1, Query("SELECT * FROM Ｔ＿予約 WHERE ID = 6001 AND 生徒番号 = 601").Rows.Count)
             Dim list = f.tblYoyaku.Rows.Cast(Of DataRow)().Where(Function(r) CInt(r(2)) = 6001).ToList()
             Assert.Single(list)
+            Assert.EndsWith("Delete.jpg", CStr(list(0)("取消")))
+            ' released with a click on its 取消 cell, answered Yes
+            Answer = DialogResult.Yes
+            ClickCell(f.Grid_Yoyaku, f.tblYoyaku.Rows.IndexOf(list(0)), 4)
+            Assert.True(WasShown("取り消してよろしいですか？"))
+            Assert.Equal(0, Query("SELECT * FROM Ｔ＿予約 WHERE ID = 6001").Rows.Count)
             f.Close()
         Finally
             Answer = DialogResult.OK

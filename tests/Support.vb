@@ -101,6 +101,13 @@ Public Module Support
         Xdotool(form, "key " & name)
     End Sub
 
+    ''' <summary>A click of the mouse in the middle of a grid's cell.</summary>
+    Public Sub ClickCell(ByVal grid As DataGrid, ByVal row As Integer, ByVal column As Integer)
+        Dim cell = grid.GetCellBounds(row, column)
+        Dim p = grid.PointToScreen(New Drawing.Point(cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2))
+        Xdotool(grid.FindForm(), "mousemove --sync " & p.X & " " & p.Y, "click 1")
+    End Sub
+
     ''' <summary>Gives form the X input focus, as a click does, then runs each xdotool command.</summary>
     Private Sub Xdotool(ByVal form As Form, ByVal ParamArray commands() As String)
         Run(Sub()
