@@ -79,6 +79,16 @@ Public Class SearchTests
         Return Rows(form, 6).Select(Function(r) CInt(r(6))).OrderBy(Function(i) i).ToList()
     End Function
 
+    ''' <summary>Mouse clicks on the reserve (4) and detail (5) cells of book 6001's row: each opens its dialog.</summary>
+    Private Shared Sub ReserveAndDetailAnswer(ByVal form As Form, ByVal grid As DataGrid, ByVal idColumn As Integer, ByVal detail As String, ByVal label As String)
+        Dim index = CType(Member(form, "tblSearch"), DataTable).Rows.IndexOf(Rows(form, idColumn).First(Function(r) CInt(r(idColumn)) = 6001))
+        Shown.Clear()
+        ClickCell(grid, index, 4)
+        ClickCell(grid, index, 5)
+        Assert.True(WasShown("frm_Etc_Yoyaku"), label)
+        Assert.True(WasShown(detail), label)
+    End Sub
+
     ' ---- Jobs ----
 
     <Fact>
@@ -122,12 +132,7 @@ Public Class SearchTests
                     form.cob_Narabi1.Text = "かいたひと"
                     Run(Sub() CallPrivate(form, "but_Decision_Click", form.but_Decision, EventArgs.Empty))
                 End If
-                Dim index = CType(Member(form, "tblSearch"), DataTable).Rows.IndexOf(Rows(form, 5).First(Function(r) CInt(r(5)) = 6001))
-                Shown.Clear()
-                ClickCell(form.Grid_Search, index, 4)       'よやく
-                ClickCell(form.Grid_Search, index, 5)       'ないよう
-                Assert.True(WasShown("frm_Etc_Yoyaku"), again)
-                Assert.True(WasShown("frm_Etc_BookID_Detail3"), again)
+                ReserveAndDetailAnswer(form, form.Grid_Search, 5, "frm_Etc_BookID_Detail3", again)
             Next
         Finally
             If form IsNot Nothing Then form.Close()
@@ -186,12 +191,7 @@ Public Class SearchTests
             Condition(form, 1, "書名ヨミ", "ぬらり")
             For Each again In {"search 1", "search 2", "search 3"}
                 Search14(form)
-                Dim index = CType(Member(form, "tblSearch"), DataTable).Rows.IndexOf(Rows(form, 6).First(Function(r) CInt(r(6)) = 6001))
-                Shown.Clear()
-                ClickCell(form.Grid_Search, index, 4)       '予約
-                ClickCell(form.Grid_Search, index, 5)       '詳細
-                Assert.True(WasShown("frm_Etc_Yoyaku"), again)
-                Assert.True(WasShown("frm_Etc_BookID_Detail"), again)
+                ReserveAndDetailAnswer(form, form.Grid_Search, 6, "frm_Etc_BookID_Detail", again)
             Next
         Finally
             If form IsNot Nothing AndAlso Not form.IsDisposed Then form.Close()
