@@ -78,11 +78,23 @@ Partial Public Class frm_13_Search
     End Sub
 
     'リターンキーならタブキーと同じくフォーカスを次へ移す
-    ' The item combos included: a KeyDown that moved too would move twice under Mono (it raises this KeyPress anyway).
+    ' Combos are left to cob_KeyDown.
     Private Sub frm_13_Search_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
-        If e.KeyChar = ControlChars.Cr Then
+        If e.KeyChar = ControlChars.Cr AndAlso Not TypeOf Me.ActiveControl Is ComboBox Then
             Me.SelectNextControl(Me.ActiveControl, True, True, True, True)
             e.Handled = True
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Enter in a combo moves on once. Windows drops the key press after SuppressKeyPress, but Mono
+    ''' still raises the form's KeyPress: the move is posted, so that KeyPress still finds the combo
+    ''' active and leaves it.
+    ''' </summary>
+    Private Sub cob_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cob_item1.KeyDown, cob_item2.KeyDown, cob_item3.KeyDown, cob_start1.KeyDown, cob_start2.KeyDown, cob_start3.KeyDown
+        If e.KeyCode = Keys.Enter Then
+            e.SuppressKeyPress = True
+            Me.BeginInvoke(New MethodInvoker(Sub() Me.SelectNextControl(CType(sender, Control), True, True, True, True)))
         End If
     End Sub
 

@@ -200,19 +200,30 @@ Public Class SearchTests
     End Sub
 
     <Fact>
-    Public Sub Librarian_Enter_in_an_item_combo_moves_to_its_condition_box()
+    Public Sub Librarian_Enter_in_a_combo_or_a_condition_box_moves_one_input()
         Dim form As main.frm_14_Search = Nothing
         Try
             form = OpenSearch(Of main.frm_14_Search)(Seed(1))
             For n = 1 To 3
                 Dim combo = CType(Member(form, "cob_item" & n), ComboBox)
-                Run(Sub()
-                        combo.SelectedItem = "書名"
-                        combo.Focus()
-                    End Sub)
-                Key(form, "Return")
+                Run(Sub() combo.Focus())
+                Key(form, "--delay 300 alt+Down Down Down Return")     '書名, picked from the list
+                Assert.Equal("書名", combo.Text)
                 Assert.Equal("txt_start" & n, form.ActiveControl.Name)
             Next
+            Run(Sub() CType(Member(form, "txt_start1"), TextBox).Focus())
+            Key(form, "Return")
+            Assert.Equal("cob_item2", form.ActiveControl.Name)
+            ' A value list, as cob_item1's handler shows one (none of this screen's items asks for it).
+            Dim values = CType(Member(form, "cob_start1"), ComboBox)
+            Run(Sub()
+                    CType(Member(form, "txt_start1"), TextBox).Visible = False
+                    values.Visible = True
+                    CallPrivate(form, "CreateComboItem", "持ち出し禁止", values)
+                    values.Focus()
+                End Sub)
+            Key(form, "Return")
+            Assert.Equal("cob_item2", form.ActiveControl.Name)
         Finally
             If form IsNot Nothing AndAlso Not form.IsDisposed Then form.Close()
             Clean()
