@@ -55,6 +55,7 @@ Partial Public Class frm_Etc_Yoyaku
 
             '予約情報グリッドクリア
             tblYoyaku.Rows.Clear()
+            Grid_Yoyaku.DataSource = Nothing   ' unbound while refilled, as in YoyakuSearch
 
             '----------------------------------------------------------
             '   ＳＱＬ文生成
@@ -69,6 +70,7 @@ Partial Public Class frm_Etc_Yoyaku
                 Sql = Sql & "('******')AS 利用者番号, "
                 Sql = Sql & "('******')AS 利用者氏名, "
                 Sql = Sql & "('******')AS 学科, "
+                Sql = Sql & "'' AS 請求番号, "
                 Sql = Sql & "Ｔ＿図書詳細.書名, "
                 ' Single quotes in the path are doubled so it stays a valid SQL literal. For
                 ' example, a folder named it's becomes it''s.
@@ -76,7 +78,7 @@ Partial Public Class frm_Etc_Yoyaku
                 Sql = Sql & "('******')AS ふりがな, "
                 Sql = Sql & "('**')AS 性別 "
                 Sql = Sql & "FROM (Ｔ＿図書 INNER JOIN "
-                Sql = Sql & "(Ｔ＿予約 LEFT JOIN Ｔ＿生徒 ON Ｔ＿予約.生徒番号 = Ｔ＿利用者.利用者番号) ON Ｔ＿図書.ID = Ｔ＿予約.ID) "
+                Sql = Sql & "(Ｔ＿予約 LEFT JOIN Ｔ＿利用者 ON Ｔ＿予約.生徒番号 = Ｔ＿利用者.利用者番号) ON Ｔ＿図書.ID = Ｔ＿予約.ID) "
                 Sql = Sql & "INNER JOIN Ｔ＿図書詳細 ON Ｔ＿予約.ID = Ｔ＿図書詳細.ID "
                 Sql = Sql & "WHERE Ｔ＿利用者.利用者番号=" & SearchUSER & " "
                 Sql = Sql & "GROUP BY Ｔ＿予約.予約日, "
@@ -94,6 +96,7 @@ Partial Public Class frm_Etc_Yoyaku
                 Sql = Sql & "Ｔ＿利用者.利用者番号, "
                 Sql = Sql & "ISNULL(Ｔ＿利用者.利用者氏名,'') As 利用者氏名, "
                 Sql = Sql & "ISNULL(Ｔ＿利用者.利用者名,'') AS 学科, "
+                Sql = Sql & "'' AS 請求番号, "
                 Sql = Sql & "ISNULL(Ｔ＿図書詳細.書名,'')AS 書名, "
                 Sql = Sql & "('" & Replace(ImagePath, "'", "''") & "Delete.jpg') AS 取消, "
                 Sql = Sql & "ISNULL(Ｔ＿利用者.ふりがな,'')AS ふりがな, "
@@ -243,6 +246,7 @@ Partial Public Class frm_Etc_Yoyaku
                 If oConn Is Nothing = False Then
                     oConn.Close()
                 End If
+                Grid_Yoyaku.DataSource = tblYoyaku
             End Try
         End If
         ' Focus returns to the code box so the next borrower or book code can be typed at once.

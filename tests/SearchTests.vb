@@ -268,16 +268,28 @@ Public Class SearchTests
             f.lbl_BookCode1.Text = "6001"
             Run(Sub() f.Show())
             Assert.Equal("ぬらりの森", f.txt_BookName.Text)
-            Run(Sub() Enter(f, "601"))
+            Run(Sub() f.txt_Code.Focus())
+            Type(f, "601")
             Assert.Equal(1, Query("SELECT * FROM Ｔ＿予約 WHERE ID = 6001 AND 生徒番号 = 601").Rows.Count)
             Dim list = f.tblYoyaku.Rows.Cast(Of DataRow)().Where(Function(r) CInt(r(2)) = 6001).ToList()
             Assert.Single(list)
             Assert.EndsWith("Delete.jpg", CStr(list(0)("取消")))
-            ' released with a click on its 取消 cell, answered Yes
+            ' With no book chosen, the number lists the borrower's own reservations, newest first.
+            Exec("INSERT INTO Ｔ＿予約 (予約日, ID, 生徒番号) VALUES (@p0, 6003, 601)", Today.AddDays(-1))
+            Type(f, "601")
+            Assert.Equal({"ぬらりの森 もりいちろう", "ひかりの森 もりいちろう"},
+                         f.tblYoyaku.Rows.Cast(Of DataRow)().Select(Function(r) r("書名") & " " & r("生徒氏名")))
+            ' released with a click on its 取消 cell, answered Yes; the other stays
             Answer = DialogResult.Yes
-            ClickCell(f.Grid_Yoyaku, f.tblYoyaku.Rows.IndexOf(list(0)), 4)
+            ClickCell(f.Grid_Yoyaku, 0, 4)
             Assert.True(WasShown("取り消してよろしいですか？"))
             Assert.Equal(0, Query("SELECT * FROM Ｔ＿予約 WHERE ID = 6001").Rows.Count)
+            Assert.Equal(1, Query("SELECT * FROM Ｔ＿予約 WHERE ID = 6003 AND 生徒番号 = 601").Rows.Count)
+            Assert.DoesNotContain(f.tblYoyaku.Rows.Cast(Of DataRow)(), Function(r) CInt(r("ID")) = 6001)
+            ' With reservers' names hidden (Flg_Yayakumei 1) the list still comes, in asterisks (widened in class mode).
+            f.GetType().GetField("Flg_Yayakumei", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(f, "1")
+            Type(f, "601")
+            Assert.Equal({"ひかりの森 ＊＊＊＊＊＊"}, f.tblYoyaku.Rows.Cast(Of DataRow)().Select(Function(r) r("書名") & " " & r("生徒氏名")))
             f.Close()
         Finally
             Answer = DialogResult.OK
