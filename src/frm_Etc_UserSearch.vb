@@ -366,6 +366,7 @@ Public Class frm_Etc_UserSearch
         Dim objDV2 As DataView
 
         Me.tblMeibo.Rows.Clear()
+        Me.DG_User.DataSource = Nothing    ' unbound while refilled (after the clear, which resets its selection): under Mono a bound grid keeps a stale row list
 
         ' データテーブルをクリア
         If Me.tblMeibo.Columns.Count = 0 Then
@@ -470,6 +471,7 @@ Public Class frm_Etc_UserSearch
             If Not oConn Is Nothing Then
                 oConn.Close()
             End If
+            Me.DG_User.DataSource = Me.tblMeibo
         End Try
 
         objCur = CType(Me.BindingContext(Me.DG_User.DataSource), CurrencyManager)     'DataGridにDataSource="データテーブル" が必要  の状態

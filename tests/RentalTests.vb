@@ -472,19 +472,25 @@ Public Class RentalTests
     Public Sub Borrower_search_brings_the_number_back_and_looks_it_up()
         Clean()
         Borrower(500)
+        Borrower(501)
         Dim form = Open()
+        Dim picked As String = ""
         Try
             WithDialog(Of main.frm_Etc_UserSearch)(Sub(d)
-                                                       d.txt_NameMeibo.Text = "利用者500"
-                                                       CallPrivate(d, "btn_Search_Click_1", d.btn_Search, EventArgs.Empty)
+                                                       For Each name In {"利用者501", "利用者50"}     ' two searches, then a click on the second row
+                                                           d.txt_NameMeibo.Text = name
+                                                           CallPrivate(d, "btn_Search_Click_1", d.btn_Search, EventArgs.Empty)
+                                                       Next
+                                                       picked = CStr(d.tblMeibo.Rows(1)(0))
+                                                       ClickCell(d.DG_User, 1, 1)
                                                        CallPrivate(d, "btn_Find_Click_1", d.btn_Find, EventArgs.Empty)
                                                    End Sub,
                                                    Sub()
                                                        form.btn_Search.Focus()   ' as the click does
                                                        form.btn_Search.PerformClick()
                                                    End Sub)
-            Assert.Equal("500", form.txt_GuestCode.Text)
-            Assert.Equal("利用者500", form.txt_Simei.Text)      ' looked up
+            Assert.Equal(picked, form.txt_GuestCode.Text)
+            Assert.Equal("利用者" & picked, form.txt_Simei.Text)      ' looked up
             Assert.Equal("0", form.txt_KojinKasidasi.Text)
         Finally
             form.Close()
