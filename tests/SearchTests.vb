@@ -239,7 +239,7 @@ Public Class SearchTests
             sortFile = CStr(GetPrivate(form, "KensakuFILENAME"))
             File.WriteAllText(sortFile, "<Narabikae><Personal1>著者名かな</Personal1></Narabikae>")
             Condition(form, 1, "書名ヨミ", "ぬらり")
-            Run(Sub() CallPrivate(form, "but_search_Click", form.but_search, EventArgs.Empty))
+            Search14(form)
             Assert.Equal({6002, 6001}, Rows(form, 6).Select(Function(r) CInt(r(6))))
         Finally
             If sortFile <> "" Then File.Delete(sortFile)
