@@ -58,6 +58,9 @@ Public Class frm_Etc_UserSearch
         ' them.
         Call CreateDataTable()
         Call CreateDG_MeiboStyle()
+        ' No new-row line before the first search either, as CreateDG_MeiboList leaves it: under Mono a
+        ' click on the empty list would start editing that line and end every window.
+        CType(CType(Me.BindingContext(Me.DG_User.DataSource), CurrencyManager).List, DataView).AllowNew = False
 
     End Sub
 

@@ -477,6 +477,9 @@ Public Class RentalTests
         Dim picked As String = ""
         Try
             WithDialog(Of main.frm_Etc_UserSearch)(Sub(d)
+                                                       ClickAt(d.DG_User, d.DG_User.Width \ 2, d.DG_User.Height \ 2)   ' the empty list first, then 決定
+                                                       ClickAt(d.btn_Find, d.btn_Find.Width \ 2, d.btn_Find.Height \ 2)
+                                                       Assert.True(WasShown("利用者が選択されていません。"))
                                                        For Each name In {"利用者501", "利用者50"}     ' two searches, then a click on the second row
                                                            d.txt_NameMeibo.Text = name
                                                            CallPrivate(d, "btn_Search_Click_1", d.btn_Search, EventArgs.Empty)
@@ -489,6 +492,7 @@ Public Class RentalTests
                                                        form.btn_Search.Focus()   ' as the click does
                                                        form.btn_Search.PerformClick()
                                                    End Sub)
+            Assert.False(form.IsDisposed)                               ' the click on the empty list closed no window
             Assert.Equal(picked, form.txt_GuestCode.Text)
             Assert.Equal("利用者" & picked, form.txt_Simei.Text)      ' looked up
             Assert.Equal("0", form.txt_KojinKasidasi.Text)

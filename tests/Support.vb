@@ -104,8 +104,13 @@ Public Module Support
     ''' <summary>A click of the mouse in the middle of a grid's cell.</summary>
     Public Sub ClickCell(ByVal grid As DataGrid, ByVal row As Integer, ByVal column As Integer)
         Dim cell = grid.GetCellBounds(row, column)
-        Dim p = grid.PointToScreen(New Drawing.Point(cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2))
-        Xdotool(grid.FindForm(), "mousemove --sync " & p.X & " " & p.Y, "click 1")
+        ClickAt(grid, cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2)
+    End Sub
+
+    ''' <summary>A click of the mouse at a point of a control.</summary>
+    Public Sub ClickAt(ByVal control As Control, ByVal x As Integer, ByVal y As Integer)
+        Dim p = control.PointToScreen(New Drawing.Point(x, y))
+        Xdotool(control.FindForm(), "mousemove --sync " & p.X & " " & p.Y, "click 1")
     End Sub
 
     ''' <summary>Gives form the X input focus, as a click does, then runs each xdotool command.</summary>
