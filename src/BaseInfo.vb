@@ -127,6 +127,7 @@ Public Structure BaseInfo
         gExtensionTime.ExtensionTime_S10 = 0
         gYoyaku.Yoyaku_S01 = 0
         gYoyaku.Yoyaku_S02 = 0
+        gYoyaku.Yoyaku_S03 = 0
         gYoyaku.Yoyaku_S04 = 0
         gYoyaku.Yoyaku_S05 = 0
         gYoyaku.Yoyaku_S06 = 0
