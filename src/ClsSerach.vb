@@ -32,9 +32,7 @@ Public Class ClsSerach
             strWork = String.Empty
             While SR.Read()
 
-                If IsDBNull(SR("検索除外文字")) Then
-                    strWork = ""
-                Else
+                If Not IsDBNull(SR("検索除外文字")) Then
                     ' Values from every row are joined, each trimmed first.
                     strWork = strWork & Trim(SR("検索除外文字").ToString)
                 End If
