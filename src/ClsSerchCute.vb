@@ -141,6 +141,7 @@ EndOfGuestNoList:
                 Cn.Close()
 
             End If
+            MsgBox(ex.Message,,Nothing)
             ' Leaving without an assignment returns 0, the default for Long.
             Exit Function
 
@@ -184,6 +185,7 @@ EndOfSearch:
                 Cn.Close()
 
             End If
+            MsgBox(ex.Message,,Nothing)
             ' An error also returns 0, the same as when no student has an alternative number.
             GetRecCount_OthersGestsNo = 0
 
