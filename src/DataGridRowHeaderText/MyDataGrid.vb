@@ -15,18 +15,18 @@ Public Class MyDataGrid
     End Sub
 
     ''' <summary>
-    ''' The base handler is skipped only while a header selection is in progress and the left button
-    ''' is held.
+    ''' The base handler is skipped while a header selection is in progress and the left button
+    ''' is held, and while the pointer is on a row border.
     ''' </summary>
     Protected Overrides Sub OnMouseMove(ByVal e As System.Windows.Forms.MouseEventArgs)
         ' row selection in progress ?
-        If Not rowSelecting Or (e.Button And System.Windows.Forms.MouseButtons.Left) <> System.Windows.Forms.MouseButtons.Left Then
-            MyBase.OnMouseMove(e)
+        If rowSelecting And (e.Button And System.Windows.Forms.MouseButtons.Left) = System.Windows.Forms.MouseButtons.Left Then
+            Return
         End If
 
         ' row being resized - block MouseMove
         Dim ht As HitTestInfo = Me.HitTest(New Point(e.X, e.Y))
-        ' With the pointer on a row border, this returns before the second base call below.
+        ' With the pointer on a row border, this returns before the base call below.
         If ht.Type = System.Windows.Forms.DataGrid.HitTestType.RowResize Then
             Return
         Else
