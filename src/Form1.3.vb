@@ -483,6 +483,7 @@ Partial Public Class Form1
 
         Catch expression As Exception
 
+            MessageBox.Show(expression.Message)
             If myConnection.State <> ConnectionState.Closed Then myConnection.Close()
             myConnection.Dispose()
             Exit Sub
@@ -495,6 +496,7 @@ Partial Public Class Form1
 
         ' This is reached only when the query succeeded. On an exception the Catch leaves early
         ' and the grid keeps its previous binding.
+        tblStyle.MappingName = "検索"
         Grid_Search.SetDataBinding(dtSet, "検索")
 
     End Sub
