@@ -95,8 +95,8 @@ Partial Public Class Form1
 					sIsbn = sIsbn.Substring(0, 9)
 					sIsbn = "'%" & ISBN_13(sIsbn) & "%'"
 				Case 13
-					sIsbn = sIsbn.Substring(3, 9)
-					sIsbn = "'%" & ISBN_13(sIsbn) & "%'"
+					sIsbn = sIsbn.Substring(0, 12)
+					sIsbn = "'%" & sIsbn & "%'"
 				Case Else
 					sIsbn = "'%" & sIsbn & "%'"
 			End Select
@@ -385,6 +385,8 @@ Partial Public Class Form1
 
 		Catch ex As Exception
 
+			MsgBox(ex.Message, MsgBoxStyle.OkOnly, "エラー")
+
 			If cnCopy.State <> ConnectionState.Closed Then
 				cnCopy.Close()
 			End If
@@ -405,7 +407,7 @@ Partial Public Class Form1
 		Label7.Visible = True
 		Label9.Visible = True
 
-		Label9.Text = Format(tblSearch.Rows.Count, "#,###") + "さつ"
+		Label9.Text = Format(tblSearch.Rows.Count, "#,##0") + "さつ"
 
 		If tblSearch.Rows.Count > 0 Then
 
