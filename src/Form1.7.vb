@@ -155,7 +155,7 @@ Partial Public Class Form1
                             sqlReader = .ExecuteReader()
                         End With
                         If sqlReader.Read Then
-                            nsyomeiCount = sqlReader("不明冊数")
+                            nzoushoCount = sqlReader("不明冊数")
                         End If
                         sqlReader.Close()
 
@@ -201,7 +201,7 @@ Partial Public Class Form1
                             sqlReader = .ExecuteReader()
                         End With
                         If sqlReader.Read Then
-                            noyocount = sqlReader("帯出冊数")
+                            outofServeCount = sqlReader("帯出冊数")
                             drow("帯出禁止数") = sqlReader("帯出冊数")
                         End If
 
@@ -265,6 +265,7 @@ Partial Public Class Form1
             End Try
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message + " CreateGrid_editingList")
             If sqlConnection1.State <> System.Data.ConnectionState.Closed Then
                 sqlConnection1.Close()
             End If
@@ -599,7 +600,7 @@ Partial Public Class Form1
         End With
 
         If j < 3 And j >= 0 Then
-            For i1 = 0 To j
+            For i1 = 0 To 2
                 Select Case ArrOld(i1)
                     Case "本のなまえ"
                         str_code = "書名"
