@@ -54,8 +54,8 @@ Public Class Form2
         Dim y As Integer
 
 
-        Here = Screen.GetWorkingArea(Me).Height
-        Wide = Screen.GetWorkingArea(Me).Width
+        Here = Screen.GetWorkingArea(Me).Bottom
+        Wide = Screen.GetWorkingArea(Me).Right
 
 
         ScreenH = Me.Size.Height
@@ -202,6 +202,7 @@ Public Class Form2
         Catch ex As Exception
             If oDataReader Is Nothing = False Then oDataReader.Close()
             If m_oConn Is Nothing = False Then m_oConn.Close()
+            MessageBox.Show(ex.Message & " :GetBookInfo1")
             GetBookInfo1 = False
         Finally
             If oDataReader Is Nothing = False Then oDataReader.Close()
