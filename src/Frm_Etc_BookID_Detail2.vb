@@ -20,7 +20,6 @@ Public Class frm_Etc_BookID_Detail2
         End Get
         Set(ByVal Value As String)
             IN_BOOK_ID = Value
-            Local_Msg_Set()
 
             ' The file is optional; without it School_Mode stays 0 (kana messages) and Strubg
             ' stays unset, and only the Mode and UseMstDir elements are read.
@@ -36,6 +35,7 @@ Public Class frm_Etc_BookID_Detail2
                 End While
                 xml.Close()
             End If
+            Local_Msg_Set()
 
             ' Strubg is joined straight to the file name, so UseMstDir must end with a path
             ' separator, e.g. "C:\Data\" gives "C:\Data\Sp_dbv50.mdb".
@@ -229,6 +229,9 @@ Public Class frm_Etc_BookID_Detail2
     ''' count, and an error also returns 0, which shows the book as lendable.
     ''' </summary>
     Private Function GetRentalCount(ByVal IN_BOOK_NO As Double) As Long
+        Dim oConn As New SqlClient.SqlConnection
+        Dim oCommand As New SqlClient.SqlCommand
+        Dim oDataReader As SqlClient.SqlDataReader = Nothing
         Dim strSQL As String
         strSQL = "SELECT 登録番号 "
         strSQL += "FROM Ｔ＿貸出 "
