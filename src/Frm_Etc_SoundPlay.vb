@@ -102,19 +102,18 @@ Public Class frm_Etc_SoundPlay
 
                 'nodeに入っている要素をインデックスで判定
                 Select Case lp
-                    ' Each element must hold text; an empty element has no child node to read a
-                    ' value from.
+                    ' An empty element reads as empty text.
                     Case 0
                         '貸出冊数超過
-                        ComboBox1.Text = wkNode.ChildNodes(0).Value
+                        ComboBox1.Text = wkNode.InnerText
 
                     Case 1
                         '貸出日数超過
-                        ComboBox2.Text = wkNode.ChildNodes(0).Value
+                        ComboBox2.Text = wkNode.InnerText
 
                     Case 2
                         '取り置きあり
-                        ComboBox3.Text = wkNode.ChildNodes(0).Value
+                        ComboBox3.Text = wkNode.InnerText
 
                     ' Elements after the third are read past and ignored.
                     Case Else
@@ -156,6 +155,7 @@ Public Class frm_Etc_SoundPlay
 
         wk_Comm_ClassMeibo.Connection = wk_Conn_ClassMeibo
         wk_Comm_ClassMeibo.CommandText = sql_ClassMeibo
+        Try
         wk_Conn_ClassMeibo.Open()
         wk_DR_ClassMeibo = wk_Comm_ClassMeibo.ExecuteReader
 
@@ -200,9 +200,12 @@ Public Class frm_Etc_SoundPlay
         ' Starts on the blank entry, so a search needs a name until a class is chosen.
         cmb_ClassMeibo.SelectedIndex = 0
 
+        Finally
+        If wk_DR_ClassMeibo IsNot Nothing Then wk_DR_ClassMeibo.Close()
         If wk_Conn_ClassMeibo.State = ConnectionState.Open Then
             wk_Conn_ClassMeibo.Close()
         End If
+        End Try
     End Sub
 
     ''' <summary>データテーブルを作成する </summary>
@@ -546,7 +549,8 @@ Public Class frm_Etc_SoundPlay
             If Not (oConn Is Nothing) Then
                 oConn.Close()
             End If
-            Return CLng(oExcept.Message)
+            MessageBox.Show(oExcept.Message)
+            Return 0
         Finally
             If Not (oDataReader Is Nothing) Then
                 oDataReader.Close()
