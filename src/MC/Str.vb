@@ -159,6 +159,7 @@ Friend Module Str
 
         If System.IO.File.Exists(passFILENAME) = True Then
             Dim xtr As New XmlTextReader(passFILENAME) '取得したバスのXMLを読込ます
+            Try
             ' With no resolver, the reader does not fetch external DTDs or entities that the file
             ' refers to.
             xtr.XmlResolver = Nothing
@@ -171,7 +172,9 @@ Friend Module Str
                         ret = xtr.ReadString()
                 End Select
             End While
-            xtr.Close()
+            Finally
+                xtr.Close()
+            End Try
         Else
             ret = "YOUR_DB_PASSWORD"
         End If
