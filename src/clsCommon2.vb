@@ -192,11 +192,11 @@ Imports System.Text
                ' The date written in the eighth field is ten years after A8.
                Syukkobi = Syukkobi.AddYears(10)
 
-               A3 = CInt(A3.ToString("000000"))
+               Dim A3Str As String = A3.ToString("000000")
                ' A6 is padded to ten digits, so 42 is written as 0000000042.
                Shubetu = A6.ToString("0000000000")
 
-               Dim logMsg = A1 & vbTab & TourokubiStr & vbTab & A3 & vbTab & _
+               Dim logMsg = A1 & vbTab & TourokubiStr & vbTab & A3Str & vbTab & _
                                  YosokubiStr & vbTab & A5 & vbTab & _
                                  Shubetu & vbTab & A7 & vbTab & _
                                  Syukkobi.ToString("yyyyMMdd") & vbTab & A9 & vbTab & A10 & vbTab & A11 & vbTab & A12 & vbTab & A13 & vbTab & A14 & vbTab & A15 & vbTab & A16 & vbTab & A17 & vbTab & A18 & vbTab & A19
