@@ -55,6 +55,7 @@ Public Class clsReSql
 
             SQL.CommandText = strSql
 
+            SQL.Parameters.Clear()
             SQL.Parameters.Add(New SqlClient.SqlParameter("@返却予定日", SqlDbType.DateTime))
 
             SQL.Parameters("@返却予定日").Value = IN_HenkyakuYotei '返却予定日の値
@@ -277,7 +278,7 @@ Public Class clsReSql
             MessageBox.Show(ex.ToString)
             If Not Dr1 Is Nothing Then
                 Dr1.Close()
-                Dr2.Close()
+                If Not Dr2 Is Nothing Then Dr2.Close()
             End If
             If Not Cnn1 Is Nothing Then
                 Cnn1.Close()
@@ -286,7 +287,7 @@ Public Class clsReSql
         Finally
             If Not Dr1 Is Nothing Then
                 Dr1.Close()
-                Dr2.Close()
+                If Not Dr2 Is Nothing Then Dr2.Close()
             End If
 
             If Not Cnn1 Is Nothing Then
@@ -1045,6 +1046,8 @@ Public Class clsReSql
             Beep()
             Return False
 
+        Finally
+            cn.Close()
         End Try
 
     End Function
