@@ -39,6 +39,7 @@ Public Class frm_05_Map_Print1
 
         '読み込んだ設定ファイルのDOMTree形式の読込み
         Dim root As XmlNodeList = xmlDoc.SelectNodes("/MAP")
+        Dim reportStarted As Boolean = False
 
         'ルート下のノードをコレクションに取り出し
         For Each root1 As XmlNode In root
@@ -84,9 +85,12 @@ Public Class frm_05_Map_Print1
                 End If
                 XlsReport1.ScaleMode = AdvanceSoftware.VBReport7.ScaleMode.ReductionMode
 
-                XlsReport1.Report.Start()      '■レポート開始
+                If Not reportStarted Then
+                    XlsReport1.Report.Start()      '■レポート開始
 
-                XlsReport1.Report.File()
+                    XlsReport1.Report.File()
+                    reportStarted = True
+                End If
 
                 '表示したいチャプターのxmlファイルからのデータでファイル選択
                 Select Case txt_WK_Point
@@ -184,6 +188,7 @@ Public Class frm_05_Map_Print1
                 ' formatting.
                 XlsReport1.Cell("**冊数").Value = txt_Count   '本日の値読込後のＸＬＳRにセット
                 XlsReport1.Cell("**周目").Value = txt_WorldCount   '本日の値読込後のＸＬＳRにセット
+                XlsReport1.Page.End()
 
             Next
         Next
@@ -205,8 +210,7 @@ Public Class frm_05_Map_Print1
             End If
         End If
 
-        ' The viewer gets the document only after Page.End and Report.End close the report.
-        XlsReport1.Page.End()
+        ' The viewer gets the document only after Report.End closes the report.
         XlsReport1.Report.End()         '■レポート終了
 
         ' Zoom is a percentage; 100 shows the page at full size.
