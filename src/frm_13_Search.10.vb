@@ -24,9 +24,9 @@ Partial Public Class frm_13_Search
                     And e.KeyChar <> vbBack Then e.Handled = True
                 Dim objEncode As Encoding = Encoding.GetEncoding("Shift_Jis")
                 ' KeyPress fires before the key reaches the box, so this counts the text without
-                ' the pending character. Here the key is also cancelled, so at 10 bytes or more
-                ' the text is cut back to the first 10 bytes and stays there.
-                If objEncode.GetByteCount(txt_start3.Text) > 9 Then
+                ' the pending character. Here any key but backspace is also cancelled, so at 10
+                ' bytes or more the text is cut back to the first 10 bytes and stays there.
+                If objEncode.GetByteCount(txt_start3.Text) > 9 And e.KeyChar <> vbBack Then
                     e.Handled = True
                     ' The cap counts Shift_JIS bytes, not characters: a full-width character
                     ' counts as 2.
@@ -63,10 +63,7 @@ Partial Public Class frm_13_Search
                 ' With the pending key added after the cut, these fields hold up to 255
                 ' single-byte characters, or about 127 full-width ones.
                 If objEncode.GetByteCount(txt_start3.Text) > 254 Then
-                    txt_start3.Text = _
-                        objEncode.GetChars( _
-                        objEncode.GetBytes(txt_start3.Text) _
-                        , 0, 254)
+                    txt_start3.Text = CutByBytes(txt_start3.Text, objEncode, 254)
                     '文字数を超える場合、超えた文字を除外する
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
@@ -112,7 +109,7 @@ Partial Public Class frm_13_Search
                 Dim objEncode As Encoding = Encoding.GetEncoding("Shift_Jis")
                 ' Example: with 4 digits typed, the next key cuts the text to 3 and then adds
                 ' itself, so the year never grows past 4 digits.
-                If objEncode.GetByteCount(txt_start3.Text) > 3 Then
+                If objEncode.GetByteCount(txt_start3.Text) > 3 And e.KeyChar <> vbBack Then
                     txt_start3.Text = _
                         objEncode.GetChars( _
                         objEncode.GetBytes(txt_start3.Text) _
@@ -249,4 +246,14 @@ Partial Public Class frm_13_Search
         End Select
 
     End Sub
+
+    ' Returns the longest leading part of value whose byte count fits in maxBytes,
+    ' without splitting a double-byte character.
+    Private Function CutByBytes(ByVal value As String, ByVal enc As Encoding, ByVal maxBytes As Integer) As String
+        Dim n As Integer = value.Length
+        Do While n > 0 AndAlso enc.GetByteCount(value.Substring(0, n)) > maxBytes
+            n -= 1
+        Loop
+        Return value.Substring(0, n)
+    End Function
 End Class
