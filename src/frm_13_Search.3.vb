@@ -133,7 +133,7 @@ Partial Public Class frm_13_Search
             Dim column As Integer = Me.Grid_Search.CurrentCell.ColumnNumber
 
             '予約列の場合
-            If column = tblSearch.Columns.Count - 4 Then
+            If Flg_Yoyaku = 1 AndAlso column = tblSearch.Columns.Count - 4 Then
                 ' InStr matches the file name anywhere inside the full icon path in column 3.
                 ' Zoom_3, Zoom_2 and Zoom_1 block reservation. Zoom.bmp does not match any of
                 ' these names.
@@ -221,9 +221,9 @@ Partial Public Class frm_13_Search
 
     Private Sub but_first_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles but_first.Click
 
-        Cursor = Cursors.WaitCursor
-
         If tblSearch.Rows.Count = 0 Then Exit Sub
+
+        Cursor = Cursors.WaitCursor
 
         Dim oldRow As Integer       '上の行 int型
 
