@@ -42,7 +42,6 @@ Partial Public Class frm_13_Search
                 txt_start1.Width = 144
                 lbl_start.Visible = True
                 txt_start1.ImeMode = Windows.Forms.ImeMode.Off
-                txt_start2.ImeMode = Windows.Forms.ImeMode.Off
 
             ' Date fields swap the text box for the masked date box txt_Date1. The IME is turned
             ' off on it.
@@ -194,7 +193,6 @@ Partial Public Class frm_13_Search
                 cob_start2.Visible = False
                 cob_start2.Width = 200
                 lbl_start.Visible = True
-                txt_start1.ImeMode = Windows.Forms.ImeMode.Hiragana
                 txt_start2.ImeMode = Windows.Forms.ImeMode.Hiragana
 
         End Select
@@ -351,10 +349,9 @@ Partial Public Class frm_13_Search
                 cn.Open()
                 dr = cm.ExecuteReader()
 
-                ' The list is cleared only after the query has run. An error before this point
-                ' leaves the previous items in place. An error while reading leaves a partial
-                ' list, since the Catch block does not rethrow. Clearing here keeps repeated
-                ' selections from stacking duplicates.
+                ' The list is cleared only after the query has run. On an error the Catch block
+                ' resets the list to the blank item only and shows the message. Clearing here
+                ' keeps repeated selections from stacking duplicates.
                 Obj.Items.Clear()
                 ' The blank item sits at index 0, so index 0 means no value has been chosen for
                 ' this field.
@@ -369,6 +366,11 @@ Partial Public Class frm_13_Search
                 Obj.SelectedIndex = 0       ' 項目の選択したところが空白なるよう
 
             Catch ex As Exception
+
+                Obj.Items.Clear()
+                Obj.Items.Add("")
+                Obj.SelectedIndex = 0
+                MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
                 If dr Is Nothing = False Then
                     dr.Close()
