@@ -59,11 +59,10 @@ Partial Public Class frm_13_Search
         SelectSQL = SelectSQL & "Ｔ＿図書詳細.書名, " & vbCrLf       '書名
         SelectSQL = SelectSQL & "Ｔ＿図書詳細.著者名, " & vbCrLf     '著者名
         SelectSQL = SelectSQL & "Ｔ＿図書詳細.出版社, " & vbCrLf     '出版社
-        If Flg_Yoyaku = 1 Then
-            SelectSQL = SelectSQL & "('" & ImagePath & "Zoom.jpg'), " & vbCrLf
-        End If
         SelectSQL = SelectSQL & "Ｔ＿図書詳細.ID, " & vbCrLf     'ID
         SelectSQL = SelectSQL & "Ｑ＿貸出可能冊数.帯出禁止カウント, "    '帯出禁止数
+        SelectSQL = SelectSQL & "Ｑ＿貸出可能冊数.貸出可能冊数, Ｑ＿貸出可能冊数.蔵書数, Ｑ＿貸出可能冊数.貸出冊数, " & vbCrLf
+        SelectSQL = SelectSQL & "Ｔ＿図書.除籍フラグ, Ｔ＿図書.不明図書フラグ, " & vbCrLf
         SelectSQL = SelectSQL & "Ｔ＿図書詳細.書名かな, " & vbCrLf          '書名かな
         SelectSQL = SelectSQL & "Ｔ＿図書詳細.著者名かな " & vbCrLf          '著者名かな
 
@@ -156,7 +155,11 @@ Partial Public Class frm_13_Search
 
                 sjisEnc = System.Text.Encoding.GetEncoding("Shift_Jis")
                 If sjisEnc.GetByteCount(txt_start1.Text) > 254 Then
-                    txt_start1.Text = sjisEnc.GetChars(sjisEnc.GetBytes(txt_start1.Text), 0, 254)
+                    Dim sTitle As String = txt_start1.Text
+                    Do While sjisEnc.GetByteCount(sTitle) > 254
+                        sTitle = sTitle.Substring(0, sTitle.Length - 1)
+                    Loop
+                    txt_start1.Text = sTitle
                     txt_start1.SelectionStart = Len(txt_start1.Text)
                 End If
 
