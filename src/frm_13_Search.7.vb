@@ -63,7 +63,11 @@ Partial Public Class frm_13_Search
             Case "書名", "副書名", "叢書名", "著者名"
                 Dim sjis As Encoding = Encoding.GetEncoding("Shift_Jis")
                 If sjis.GetByteCount(txt_start1.Text) > 254 Then
-                    txt_start1.Text = New String(sjis.GetChars(sjis.GetBytes(txt_start1.Text), 0, 255))
+                    Dim cut As String = txt_start1.Text
+                    Do While sjis.GetByteCount(cut) > 255
+                        cut = cut.Substring(0, cut.Length - 1)
+                    Loop
+                    txt_start1.Text = cut
                     txt_start1.SelectionStart = Len(txt_start1.Text)
                 End If
             Case "書名ヨミ", "副書名ヨミ", "叢書名ヨミ", "著者名ヨミ"
