@@ -24,10 +24,10 @@ Partial Public Class frm_13_Search
 
                 Dim SJIS As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_Jis")
 
-                ' Unlike the other trimming cases, the key is also rejected here. Once the text
+                ' Unlike the other trimming cases, the key (other than Backspace) is also rejected here. Once the text
                 ' reaches 10 bytes no further character is added, so this field stays at 10
                 ' digits. The trim below only shortens text that is already longer.
-                If SJIS.GetByteCount(txt_start2.Text) > 9 Then
+                If SJIS.GetByteCount(txt_start2.Text) > 9 AndAlso e.KeyChar <> ControlChars.Back Then
 
                     e.Handled = True
 
@@ -183,7 +183,11 @@ Partial Public Class frm_13_Search
                 ' At two bytes per full-width character, 499 bytes hold 249 full-width characters
                 ' plus one single-byte character.
                 If SJIS.GetByteCount(txt_start2.Text) > 499 Then
-                    txt_start2.Text = SJIS.GetChars(SJIS.GetBytes(txt_start2.Text), 0, 499)
+                    Dim trimmed As String = txt_start2.Text
+                    Do While SJIS.GetByteCount(trimmed) > 499
+                        trimmed = trimmed.Substring(0, trimmed.Length - 1)
+                    Loop
+                    txt_start2.Text = trimmed
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
 
