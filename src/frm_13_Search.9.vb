@@ -82,12 +82,9 @@ Partial Public Class frm_13_Search
 
                 If byteCount > 254 Then
                     'バイト数が規定値より大きい場合
-                    '文字列をバイト配列に変換する
-                    Dim byteArray As Byte() = dataStr.GetBytes(Me.txt_start2.Text)
-                    '配列を使って文字列を作成
                     '規定バイト目までの文字列で作成
                     Me.txt_start2.Text = _
-                     New String(dataStr.GetChars(byteArray, 0, 255))
+                     CutByBytes(Me.txt_start2.Text, dataStr, 255)
                     Me.txt_start2.SelectionStart = Len(Me.txt_start2.Text)
 
                 End If
@@ -264,15 +261,12 @@ Partial Public Class frm_13_Search
                 '文字列のバイト数(Shift_JIS)を取得する
                 Dim byteCount As Integer = dataStr.GetByteCount(txt_start2.Text)
 
-                ' Text over 499 bytes keeps its first 499 bytes.
+                ' Text over 499 bytes keeps the whole characters that fit in its first 499 bytes.
                 If byteCount > 499 Then
                     'バイト数が規定値より大きい場合
-                    '文字列をバイト配列に変換する
-                    Dim byteArray As Byte() = dataStr.GetBytes(Me.txt_start2.Text)
-                    '配列を使って文字列を作成
                     '規定バイト目までの文字列で作成
                     Me.txt_start2.Text = _
-                     New String(dataStr.GetChars(byteArray, 0, 499))
+                     CutByBytes(Me.txt_start2.Text, dataStr, 499)
                     Me.txt_start2.SelectionStart = Len(Me.txt_start2.Text)
 
                 End If
