@@ -246,9 +246,9 @@ Partial Public Class frm_14_Search
             i = 0
             Grid_Search.CaptionText = "蔵書数　-　[ " & Format(i + 1, "#,###") & " / " & Format(tblSearch.Rows.Count, "#,###") & " ] " & tblSearch.Rows(i).Item(0)
             DisPosition()
-            'カーソルを元に戻す
-            Me.Cursor = Cursors.Arrow
         End If
+        'カーソルを元に戻す
+        Me.Cursor = Cursors.Arrow
 
     End Sub
 #End Region
