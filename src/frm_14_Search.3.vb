@@ -210,7 +210,6 @@ Partial Public Class frm_14_Search
                 cob_start2.Width = 200      'コンボボックス2 のサイズ設定
                 lbl_start.Visible = True    '検索開始１・検索開始２ラベル
                 'キーボード入力のモードを遷移先入力に設定
-                txt_start1.ImeMode = System.Windows.Forms.ImeMode.Hiragana  '検索開始１
                 txt_start2.ImeMode = System.Windows.Forms.ImeMode.Hiragana  '検索開始２
 
         End Select
@@ -381,9 +380,11 @@ Partial Public Class frm_14_Search
                 Obj.SelectedIndex = 0
 
             Catch ex As Exception
-                ' On failure the method returns without telling the user. If Items.Clear already
-                ' ran, the list holds only the rows added before the error and the selection is
-                ' not reset.
+                ' On failure the list is reset to the blank item and the user is told.
+                Obj.Items.Clear()
+                Obj.Items.Add("")
+                Obj.SelectedIndex = 0
+                System.Windows.Forms.MessageBox.Show("コンボボックスのデータを取得できませんでした。" & ex.Message, Me.Text, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
                 If Not (oDataReader Is Nothing) Then
                     oDataReader.Close()
                 End If
