@@ -234,6 +234,7 @@ Partial Public Class frm_14_Search
             End If
 
         Catch ex As System.Exception
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, "エラー")
             If Not cnn Is Nothing Then
                 cnn.Close()
             End If
@@ -293,7 +294,11 @@ Partial Public Class frm_14_Search
                 'バイト数の取得
                 If enc.GetByteCount(txt_start1.Text) > 254 Then
                     '最大バイト数を超えている場合は最大バイト数まで減らす
-                    txt_start1.Text = New String(enc.GetChars(enc.GetBytes(txt_start1.Text), 0, 254))
+                    Dim sCut As String = txt_start1.Text
+                    Do While enc.GetByteCount(sCut) > 254
+                        sCut = sCut.Substring(0, sCut.Length - 1)
+                    Loop
+                    txt_start1.Text = sCut
 
                     '切り捨て後のデータでカーソル位置調整
                     txt_start1.SelectionStart = VB.Len(txt_start1.Text)
