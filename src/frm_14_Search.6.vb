@@ -147,9 +147,12 @@ Partial Public Class frm_14_Search
             Case "内容", "件名"
                 Dim enc0 As Encoding = Encoding.GetEncoding("Shift_Jis")
                 If enc0.GetByteCount(Me.txt_start1.Text) > 499 Then
-                    ' Text of 500 bytes or more is cut to its first 499 bytes, one less than the
-                    ' threshold.
-                    Me.txt_start1.Text = enc0.GetChars(enc0.GetBytes(Me.txt_start1.Text), 0, 499)
+                    ' Text of 500 bytes or more is cut to the whole characters in its first 499 bytes.
+                    Dim sCut As String = Me.txt_start1.Text
+                    Do While enc0.GetByteCount(sCut) > 499
+                        sCut = sCut.Substring(0, sCut.Length - 1)
+                    Loop
+                    Me.txt_start1.Text = sCut
                     Me.txt_start1.SelectionStart = Len(Me.txt_start1.Text)
                 End If
             Case "備考", "付記"
