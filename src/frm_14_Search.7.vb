@@ -30,9 +30,9 @@ Partial Public Class frm_14_Search
                 '----------------------------------
                 response = Encoding.GetEncoding("Shift_Jis")
                 ' Digits are one byte each in Shift_JIS, so this trips once 10 digits are present.
-                ' Handled then drops every key, Backspace included, and the text stays at 10
-                ' digits.
-                If response.GetByteCount(txt_start2.Text) > 9 Then
+                ' Handled then drops every key except Backspace, so the text stays at 10
+                ' digits until a digit is deleted.
+                If response.GetByteCount(txt_start2.Text) > 9 AndAlso e.KeyChar <> ControlChars.Back Then
                     e.Handled = True
                     txt_start2.Text = New String(response.GetChars(response.GetBytes(txt_start2.Text), 0, 10))
                     ' Assigning Text moves the caret to the start, so putting it back at the end
