@@ -54,7 +54,11 @@ Partial Public Class frm_14_Search
             Case "書名", "副書名", "叢書名", "著者名"
                 sjis = System.Text.Encoding.GetEncoding("Shift_Jis")
                 If sjis.GetByteCount(txt_start2.Text) > 254 Then
-                    txt_start2.Text = sjis.GetChars(sjis.GetBytes(txt_start2.Text), 0, 255)
+                    Dim sCut As String = txt_start2.Text
+                    Do While sjis.GetByteCount(sCut) > 255
+                        sCut = sCut.Substring(0, sCut.Length - 1)
+                    Loop
+                    txt_start2.Text = sCut
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
 
