@@ -22,7 +22,7 @@ Partial Public Class frm_14_Search
                 'バイト数チェック登録番号は10バイト
                 Dim byte_start2 As Encoding = Encoding.GetEncoding("Shift_Jis")
                 'バイト数の取得
-                If byte_start2.GetByteCount(txt_start3.Text) > 9 Then
+                If byte_start2.GetByteCount(txt_start3.Text) > 9 AndAlso e.KeyChar <> vbBack Then
                     ' Only this case swallows the key when the text is too long, so typing stops
                     ' at 10 digits. The cut keeps the first 10 Shift-JIS bytes, and digits are one
                     ' byte each.
@@ -64,7 +64,11 @@ Partial Public Class frm_14_Search
                 'バイト数の取得
                 If byte_start14.GetByteCount(txt_start3.Text) > 254 Then
                     'バイト数を超えていたら超えた文字を取り除く
-                    txt_start3.Text = New String(byte_start14.GetChars(byte_start14.GetBytes(txt_start3.Text), 0, 254))
+                    Dim cut_start14 As String = txt_start3.Text
+                    Do While byte_start14.GetByteCount(cut_start14) > 254
+                        cut_start14 = cut_start14.Substring(0, cut_start14.Length - 1)
+                    Loop
+                    txt_start3.Text = cut_start14
                     'カーソルを最後尾に移動
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
@@ -89,14 +93,14 @@ Partial Public Class frm_14_Search
                 '数字、退避キーのみ入力可能
                 If (e.KeyChar < "0" Or e.KeyChar > "9") And e.KeyChar <> vbBack Then
                     ' KeyPress runs before the key is added, so the check sees the text without
-                    ' the new key. At 4 digits the test (>3) passes, the text is cut to 3, and the
-                    ' key is still appended, so the field stays at 4 digits.
+                    ' the new key. At 4 digits a digit key passes the test (>3), the text is cut to
+                    ' 3, and the key is still appended, so the field stays at 4 digits.
                     e.Handled = True
                 End If
                 'バイト数チェック出版年は4バイト
                 Dim byte_start4 As Encoding = Encoding.GetEncoding("Shift_Jis")
                 'バイト数の取得
-                If byte_start4.GetByteCount(txt_start3.Text) > 3 Then
+                If byte_start4.GetByteCount(txt_start3.Text) > 3 AndAlso Not e.Handled AndAlso e.KeyChar <> vbBack Then
                     'バイト数を超えていたら超えた文字を取り除く
                     txt_start3.Text = New String(byte_start4.GetChars(byte_start4.GetBytes(txt_start3.Text), 0, 3))
                     'カーソルを最後尾に移動
