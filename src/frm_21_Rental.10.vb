@@ -673,14 +673,15 @@ Partial Public Class frm_21_Rental
             End If
             SQL.ExecuteNonQuery()
         Catch ex As Exception
-            ' Errors are appended to SPJr_GetRentalSerch_ERR.txt in the program folder and are not
-            ' rethrown. The caller therefore cannot tell that the update failed.
-            Dim errMsg As String = vbCrLf & vbCrLf & Now & ":" & TourokuNo.ToString & " :GetRentalSerch"
+            ' Errors are appended to SPJr_GetRentalSerch_ERR.txt in the program folder and are
+            ' rethrown, so the caller can tell that the update failed.
+            Dim errMsg As String = vbCrLf & vbCrLf & Now & ":" & TourokuNo.ToString & " :GetRentalSerch" & vbCrLf & ex.ToString
             Dim objSW As System.IO.StreamWriter = New _
             System.IO.StreamWriter(Application.StartupPath & "\SPJr_GetRentalSerch_ERR.txt", True, System.Text.Encoding.Default)
             objSW.Write(errMsg)
             objSW.Close()
             If Cn.State = ConnectionState.Open Then Cn.Close()
+            Throw
         End Try
         ' The connection is closed on both paths, so each call opens a fresh one.
         If Cn.State = ConnectionState.Open Then Cn.Close()
