@@ -138,11 +138,12 @@ Partial Public Class frm_21_Rental
                         If m_gBaseInfo.Mediumcheck = False Then
                             If SerchKasidasiSassuu("", Nothing) = False Then
                                 If (Group_Code.Visible = False) Then
-                                    txt_AllCode.Text = ""
+                                    txt_GuestCode.Text = ""
+                                    txt_BooksCode.Text = ""
                                     lbl_Simei2.Text = ""
                                     lbl_siryoumei.Text = ""
                                     lbl_action.Text = ""
-                                    txt_AllCode.Focus()
+                                    txt_GuestCode.Focus()
                                     Exit Sub
                                 Else
                                     '無かったらの終わり
