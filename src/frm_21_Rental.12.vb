@@ -343,10 +343,14 @@ Partial Public Class frm_21_Rental
                 'Ｐ型なら通帳印字すべき状態を示すフラグがON
                 If BankbookCK Then
                     ' Int(txt_BooksCode.Text) needs a numeric book code.
-                    clsCommon2.WriteBankbook(0, Nitiji_K, dt.ToString("HHmmss"), Nitiji_H, "", txt_GuestCode.Text, _
-                                            BankBookName, dt.ToString("yyyy/MM/dd"), 1, 1, BankBookClass, _
-                                            Int(txt_BooksCode.Text), W_ISBN, W_書名, W_本体価格, W_著者名, _
-                                            W_出版社, W_分類記号, W_頁数, Nothing)
+                    Try
+                        clsCommon2.WriteBankbook(0, Nitiji_K, dt.ToString("HHmmss"), Nitiji_H, "", txt_GuestCode.Text, _
+                                                BankBookName, dt.ToString("yyyy/MM/dd"), 1, 1, BankBookClass, _
+                                                Int(txt_BooksCode.Text), W_ISBN, W_書名, W_本体価格, W_著者名, _
+                                                W_出版社, W_分類記号, W_頁数, Nothing)
+                    Catch exPrint As Exception
+                        clsCommon2.WriteExceptionLog(txt_Simei.Text & "-" & txt_BooksCode.Text & "-" & lbl_BookName.Text & "-通帳印字中にエラーになりました。", exPrint)
+                    End Try
                 End If
                 ' Cleared after every saved loan, printed or not, so one book's details never
                 ' reach the next passbook entry.
