@@ -77,8 +77,8 @@ Partial Public Class frm_21_Rental
             If Cn.State = ConnectionState.Open Then
                 Cn.Close()
             End If
-            ' Any error is logged and gives 0.
-            Return 0
+            ' Any error is logged and gives -1.
+            Return -1
         Finally
             If Not dr Is Nothing Then
                 dr.Close()
