@@ -39,6 +39,8 @@ Partial Public Class frm_21_Rental
         Select Case m_strGuestType
             Case "11"
                 '制限なし
+                SerchKasidasiSassuu = True
+                Exit Function
                 'v1.1.7.0 ADD ↓---------------------------------------------------------------------------------------------------------
             Case Else
                 ''2012/07/03 add start実装#1317
