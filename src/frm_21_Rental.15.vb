@@ -515,7 +515,6 @@ Partial Public Class frm_21_Rental
                     m_strBeforeSimei = "*クラス貸出*"
                 Else
                     lbl_Simei2.Text = txt_Simei.Text
-                    lbl_Simei2.Text = m_strBeforeSimei
                     m_strBeforeSimei = lbl_Simei2.Text
                 End If
                 Label2.Text = "さんが"
