@@ -155,11 +155,11 @@ Partial Public Class frm_21_Rental
             Else
                 dr.Read()
                 If CStr(dr("生徒番号")) = 0 Then
-                    lbl_Gakka.Text = dr("学科")
-                    lbl_Gakunen.Text = dr("学年")
-                    lbl_Class.Text = dr("クラス")
+                    lbl_Gakka.Text = dr("学科").ToString
+                    lbl_Gakunen.Text = dr("学年").ToString
+                    lbl_Class.Text = dr("クラス").ToString
                     '生徒の場合は下記の関数を実行
-                    If IsNull(CStr(dr("学科")).ToString()) Then
+                    If IsNull(dr("学科").ToString()) Then
                     Else
                         Label3.Text = CStr(dr("学科")).ToString
                         '---------------------------------------------------------------------------------
@@ -170,7 +170,7 @@ Partial Public Class frm_21_Rental
                         Label3.Text = Label3.Text & "-" & dr("学年").ToString
                         '---------------------------------------------------------------------------------
                     End If
-                    If IsNull(CStr(dr("クラス")).ToString()) Then
+                    If IsNull(dr("クラス").ToString()) Then
                     Else
                         Label3.Text = Label3.Text & "-" & CStr(dr("クラス")).ToString
                         '---------------------------------------------------------------------------------
@@ -368,6 +368,14 @@ Partial Public Class frm_21_Rental
                 txt_KojinKasidasi.Text = dr("登録番号のカウント")
             End If
         Catch ex As Exception
+            Dim str As String
+            str = vbCrLf & vbCrLf & Now & ":" + ex.ToString + " :Class_Count"
+            Dim sw As New System.IO.StreamWriter( _
+                Application.StartupPath & "\SPJr_ERR.txt", True, _
+                System.Text.Encoding.Default)
+            sw.Write(str)
+            sw.Close()
+            txt_KojinKasidasi.Text = ""
             If dr Is Nothing = False Then
                 dr.Close()
             End If
