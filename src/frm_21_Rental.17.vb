@@ -402,10 +402,11 @@ Partial Public Class frm_21_Rental
         strSQL = strSQL & "OR Ｔ＿貸出.返却年月日='" & Format(CDate(STR_DATES_RENTAL), "yyyy/MM/dd") & "') "   'この日付が更新日なのだ
         ' AND binds tighter than OR in SQL, so the parenthesised date test above is evaluated
         ' before this flag test is combined.
-        strSQL = strSQL & "AND Ｔ＿貸出.貸出中フラグ=0 "                                     'まだそのデータが返却されていなかったら
+        strSQL = strSQL & "AND (Ｔ＿貸出.貸出中フラグ=0 "                                     'まだそのデータが返却されていなかったら
         If m_gBaseInfo.RentalResultsIndication = 0 Then
             strSQL = strSQL & "OR Ｔ＿貸出.貸出中フラグ=1 "                                     '未返却のデータも表示する場合
         End If
+        strSQL = strSQL & ") "
         '2012/4/4-------------------------------------------------
         '期間限定
 
