@@ -83,13 +83,17 @@ Partial Public Class frm_21_Rental
             ' Only the first row is read. Because of the ORDER BY, that is the patron's oldest
             ' reservation in the range.
             dr.Read()
+            Dim objKashidashi As Object = dr("貸出中フラグ")
+            Dim objShomei As Object = dr("書名")
+            Dim objTorokuNo As Object = dr("登録番号")
+            dr.Close()
 
 
             '予約図書を返却した場合
-            If dr("貸出中フラグ") = 0 Then
+            If objKashidashi = 0 Then
                 '予約数のフラグ判定
-                If m_gBaseInfo.ReserveIndication = -1 Then
-                    If Junban(CStr(dr("登録番号")), m_strBeforeGuest) = True Then
+                If m_gBaseInfo.ReserveIndication = 1 Then
+                    If Junban(CStr(objTorokuNo), m_strBeforeGuest) = True Then
                         If m_gBaseInfo.ReserveIndication = 1 Then
                             ' When the flag is False, only the fixed message and WAV3 are used.
                             ' When it is True, the title and registration number are added and
@@ -104,10 +108,10 @@ Partial Public Class frm_21_Rental
                                 ' A title longer than 16 characters is cut to its first 15. A
                                 ' 20-character title shows 15 characters, and a 16-character title
                                 ' is shown whole.
-                                If Len(CStr(dr("書名"))) > 16 Then
-                                    Me.Mssage.Text = m_LOCAL_MSG(31) & "/ " & CStr(dr("書名")).Substring(0, 15) & " / " & CStr(dr("登録番号"))
+                                If Len(CStr(objShomei)) > 16 Then
+                                    Me.Mssage.Text = m_LOCAL_MSG(31) & "/ " & CStr(objShomei).Substring(0, 15) & " / " & CStr(objTorokuNo)
                                 Else
-                                    Me.Mssage.Text = m_LOCAL_MSG(31) & "/ " & CStr(dr("書名")) & " / " & CStr(dr("登録番号"))
+                                    Me.Mssage.Text = m_LOCAL_MSG(31) & "/ " & CStr(objShomei) & " / " & CStr(objTorokuNo)
                                 End If
                                 Call Chenge_Color(4)
                                 PlaySound(System.Windows.Forms.Application.StartupPath & "\Wave\" & WAV1, 0, 1)
