@@ -621,12 +621,12 @@ Partial Public Class frm_21_Rental
 
                 Mssage.BackColor = System.Drawing.Color.LightYellow
             End If
+            '2015.10.10 ここでDBから取得する 
+            T_LibraryMessage = GetLibraryMessage()
+
             ' 次に何をするか ＵＩ表示とメッセージを再取得
             Mssage.Text = T_LibraryMessage
             Call Chenge_Color(1)
-
-            '2015.10.10 ここでDBから取得する 
-            T_LibraryMessage = GetLibraryMessage()
 
         End If
 
@@ -700,7 +700,7 @@ Partial Public Class frm_21_Rental
         ' connection strings below are still set.
         If (IO.File.Exists(School)) Then
             Dim sKey As Integer = 1
-            Dim read As New XML.XmlTextReader(School)
+            Using read As New XML.XmlTextReader(School)
             read.XmlResolver = Nothing
             While (read.Read())
                 Dim value As String = read.LocalName
@@ -729,6 +729,7 @@ Partial Public Class frm_21_Rental
                 End If
 
             End While
+            End Using
         End If
 
         ' Both connection strings are set whether or not the School file existed.
