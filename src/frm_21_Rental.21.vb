@@ -359,9 +359,10 @@ Partial Public Class frm_21_Rental
             Cn.Open()
 
             dr = SQL.ExecuteReader()
-            ' With no reservation, Read finds no row and the field access throws, so the result is
-            ' "False".
-            dr.Read()
+            ' With no reservation, Read finds no row, so the result is "False".
+            If Not dr.Read() Then
+                Return CStr(False)
+            End If
 
             ' The text reader number is converted to Double for this comparison.
             If Riyousya_Ck = CStr(dr("生徒番号")) Then
@@ -528,6 +529,7 @@ Partial Public Class frm_21_Rental
 
         ' This blocks until the search form closes, and the form is told its owner by name.
         frmUserSearchForm.ShowDialog()
+        frmUserSearchForm.Dispose()
 
         '検索ボタン２のEnterイベントを発生させない
         txt_AllCode.Focus()
