@@ -98,7 +98,8 @@ Partial Public Class frm_21_Rental
                 End If
                 CreateSyukujitu = False : Exit Function
             Case 9
-                If Kyukan.Day = homeNo Then CreateSyukujitu = "秋分の日" : Exit Function        '秋分の日　「9月23または24日」
+                If Kyukan.Year >= 1980 Then homeNo = Int(23.2488 + 0.242194 * (Kyukan.Year - 1980) - Int((Kyukan.Year - 1980) / 4)) Else homeNo = Int(23.2588 + 0.242194 * (Kyukan.Year - 1980) - Int((Kyukan.Year - 1983) / 4))
+                If Kyukan.Day = homeNo Then CreateSyukujitu = True : Exit Function        '秋分の日　「9月23または24日」
                 If Kyukan.Year >= 2003 Then
                     Work_Date = (Kyukan.Day - 1) \ 7 + 1 & Weekday(Kyukan)
                     If Work_Date = "32" Then CreateSyukujitu = True : Exit Function             '敬老の日　「9月第3月曜日」
