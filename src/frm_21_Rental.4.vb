@@ -307,6 +307,7 @@ Partial Public Class frm_21_Rental
         Dim INSTUDENTNO As Double
         INSTUDENTNO = Me.INSTUDENTNO
         '貸出者の履歴がなかった場合にデータグリッドをクリアできるように変更する
+        Me.m_tblRental_Kanendo.Clear()
         If Me.m_tblRental_Kanendo.Columns.Count = 0 Then
             Me.m_tblRental_Kanendo.Clear()
             Me.m_tblRental_Kanendo.Columns.Clear()
@@ -344,7 +345,7 @@ Partial Public Class frm_21_Rental
         If Me.txt_GuestCode.Text <> "0" Then
             Srk1 = Srk1 + "WHERE Ｔ＿貸出.生徒番号=" & CStr(INSTUDENTNO) & " "
         Else
-            Srk1 = Srk1 + "WHERE " + _
+            Srk1 = Srk1 + "WHERE Ｔ＿貸出.生徒番号=0 AND " + _
                            "Ｔ＿貸出.学科=@Gakka AND " + _
                            "Ｔ＿貸出.学年=@Gakunen AND " + _
                            "Ｔ＿貸出.クラス=@Class "
@@ -421,6 +422,10 @@ Partial Public Class frm_21_Rental
         Catch ex As Exception
             Dim strMsg As String
             strMsg = ControlChars.CrLf & ControlChars.CrLf & VB.DateAndTime.Now & ":" & ex.ToString & " :CreateRental_WK1_Kanendo"
+
+            Dim objErrWriter As New System.IO.StreamWriter(System.Windows.Forms.Application.StartupPath & "\SPJr_ERR.txt", True, System.Text.Encoding.Default)
+            objErrWriter.Write(strMsg)
+            objErrWriter.Close()
 
             If Not dr Is Nothing Then dr.Close()
             If Cn2.State = ConnectionState.Open Then Cn2.Close()
