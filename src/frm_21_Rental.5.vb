@@ -175,6 +175,13 @@ Partial Public Class frm_21_Rental
                     End If
 
                 Else
+                    If Select_Gequal = 0 Then
+                        If txt_GuestCode.Text <> "" Then
+                            Select_Gequal = txt_GuestCode.Text
+                        ElseIf m_strBeforeGuest <> "" Then
+                            Select_Gequal = m_strBeforeGuest
+                        End If
+                    End If
                     CreateRentalHistory(Select_Gequal)
                     txt_GuestCode.Focus()
                     If m_tblRental.Rows.Count > 0 Then
@@ -435,7 +442,7 @@ Partial Public Class frm_21_Rental
         If SerchRentalPeriod() = False Then
             Call Color_Chenge()
             Select Case lbl_Proc.Text
-                Case "貸出"
+                Case "貸出", "本をかりる"
                     If Group_Code.Visible = False Then
                         txt_GuestCode.ReadOnly = False
                         txt_GuestCode.Enabled = True
@@ -454,7 +461,7 @@ Partial Public Class frm_21_Rental
                     Mssage.Text = T_LibraryMessage
                     Call Chenge_Color(1)
 
-                Case "返却"
+                Case "返却", "本をかえす"
                     Call FormInfoClear(True)
 
                     If Group_Code.Visible = True Then
@@ -483,7 +490,7 @@ Partial Public Class frm_21_Rental
         Else
             Call Color_Chenge()
             Select Case lbl_Proc.Text
-                Case "貸出"
+                Case "貸出", "本をかりる"
                     If Group_Code.Visible = False Then
                         txt_GuestCode.ReadOnly = False
                         txt_GuestCode.Enabled = True
@@ -500,7 +507,7 @@ Partial Public Class frm_21_Rental
                     Mssage.Text = T_LibraryMessage
                     Call Chenge_Color(1)
 
-                Case "返却"
+                Case "返却", "本をかえす"
 
                     Call FormInfoClear(True)
 
