@@ -453,7 +453,7 @@ Partial Public Class frm_21_Rental
                 Me.BankBookName = CType(oDataReader("利用者氏名"), String).ToString()
                 lbl_Gakka.Text = Trim(oDataReader("利用者区分").ToString)
                 Me.m_strGuestType = CType(oDataReader("利用者"), String)
-                If IsNull(CType(oDataReader("利用者区分"), String).ToString()) Then
+                If IsNull(oDataReader("利用者区分").ToString()) Then
                     ' Whether the 利用者区分 value is appended after a hyphen depends on IsNull.
                     Label3.Text = Riyousya_Search(CType(m_strGuestType, String)).ToString()
                 Else
