@@ -592,9 +592,8 @@ Partial Public Class frm_21_Rental
             While dr.Read
 
                 If MSG.Trim.Length <> 0 Then MSG &= ""
-                ' A NULL message makes CStr throw. Text already gathered is discarded and "" is
-                ' returned.
-                MSG &= CStr(dr("メッセージ")).ToString
+                ' NULL rows are skipped instead of failing the whole read.
+                If Not dr("メッセージ") Is DBNull.Value Then MSG &= CStr(dr("メッセージ")).ToString
 
             End While
 
