@@ -78,7 +78,7 @@ Partial Public Class frm_21_Rental
                     Case "F000000009"
                         '使わない
 
-                    Case "F0000000010"
+                    Case "F000000010"
                         Call keyDownF10()
 
                 End Select
@@ -216,6 +216,7 @@ Partial Public Class frm_21_Rental
                             ' For an unknown borrower, every borrower, book and count field is
                             ' cleared, along with the history grid.
                             If GetStudentInfo(txt_GuestCode.Text) = False Then
+                                Dim NotFoundGuest As String = txt_GuestCode.Text
                                 m_tblRental.Clear()
                                 txt_AllCode.Text = ""
                                 txt_GuestCode.Text = ""
@@ -243,7 +244,7 @@ Partial Public Class frm_21_Rental
                                 Mssage.Text = m_LOCAL_MSG(14)    'LOCAL_MSG
                                 Call Chenge_Color(2)
 
-                                clsCommon2.WriteTraceLog(txt_GuestCode.Text & "-" & "該当する利用者がいません。".ToString.ToString(), Nothing)
+                                clsCommon2.WriteTraceLog(NotFoundGuest & "-" & "該当する利用者がいません。".ToString.ToString(), Nothing)
 
 
                                 txt_GuestCode.Text = ""
@@ -535,14 +536,9 @@ Partial Public Class frm_21_Rental
             ' ???システムでない時のみ検索処理実行2010.11.08********************************************END
             '数値チェック
             If Not (IsNumeric(txt_BooksCode.Text)) Then
-                Mssage.Text = Mssage_MSG
+                Mssage.Text = ErrMsg_NotBookNo
                 Call Chenge_Color(2)
-                If Mssage_MSG.Length > 0 Then
-                    Mssage_MSG = "資料では数値を入力してください。"
-                    Call Chenge_Color(2)
-                Else
-                    lbl_BookName.Text = ""
-                End If
+                lbl_BookName.Text = ""
 
                 txt_BooksCode.Focus()
                 Exit Sub
