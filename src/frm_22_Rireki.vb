@@ -488,7 +488,7 @@ Public Class frm_22_Rireki
         DG_Rireki.TableStyles(0).AllowSorting = False
         DG_Rireki.PreferredRowHeight = 15
         DG_Rireki.HeaderBackColor = Color.Blue
-        DG_Rireki.HeaderForeColor = Color.Blue
+        DG_Rireki.HeaderForeColor = Color.White
         DG_Rireki.DataSource = tblRireki
         DG_Rireki.ReadOnly = True
         'グリッドの扱い
@@ -870,6 +870,7 @@ Public Class frm_22_Rireki
 
             Return True
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
         Finally
             If oReader IsNot Nothing Then oReader.Close()
@@ -1311,7 +1312,7 @@ Public Class frm_22_Rireki
         If Len(Me.txt_TourokuNo.Text) > 0 Then
             ' Leaving the box loads the book and sets Book_No. The history itself is drawn later,
             ' when the end date is validated or Enter is pressed.
-            If Not GetBookInfo(Me.txt_TourokuNo.Text) Then
+            If Not IsNumeric(Me.txt_TourokuNo.Text) OrElse Not GetBookInfo(Me.txt_TourokuNo.Text) Then
                 ' Unlike Book_Name, a miss here writes a not-found note into the title box and
                 ' always resets both dates to the default range.
                 Me.txt_Syomei.Text = "資料が存在しません"
@@ -1376,7 +1377,7 @@ Public Class frm_22_Rireki
         End If
 
         If Len(Me.txt_TourokuNo.Text) > 0 Then
-            If Not GetBookInfo(Me.txt_TourokuNo.Text) Then
+            If Not IsNumeric(Me.txt_TourokuNo.Text) OrElse Not GetBookInfo(Me.txt_TourokuNo.Text) Then
                 Me.txt_Syomei.Text = ""
                 Me.txt_TourokuNo.Text = ""
                 txt_Seikyu.Text = ""
@@ -1458,6 +1459,7 @@ Public Class frm_22_Rireki
             txt_TourokuNo.Clear()
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
         Finally
             If oReader IsNot Nothing Then oReader.Close()
@@ -1624,6 +1626,7 @@ Public Class frm_22_Rireki
                 End If
 
             End While
+            tr.Close()
         End If
     End Sub
 #End Region
