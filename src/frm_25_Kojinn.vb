@@ -647,6 +647,7 @@ Public Class frm_25_Kojinn
         MyCommand.Parameters.AddWithValue("@Seito", Seito)
 
         'データベースを開く
+        Try
         Connection1.Open()
 
         myReader = MyCommand.ExecuteReader()
@@ -659,10 +660,10 @@ Public Class frm_25_Kojinn
             Select Case Mode
                 Case 0
                     If myReader("ふりがな") Is System.DBNull.Value Then
-                        furigana = CType(myReader("利用者氏名"), String).ToString()
+                        furigana = myReader("利用者氏名").ToString()
                     Else
                         If myReader("ふりがな") = "" Then
-                            furigana = CType(myReader("利用者氏名"), String).ToString()
+                            furigana = myReader("利用者氏名").ToString()
                         Else
                             furigana = CType(myReader("ふりがな"), String)
 
@@ -671,7 +672,7 @@ Public Class frm_25_Kojinn
                         End If
                     End If
                 Case Else
-                    furigana = CType(myReader("利用者氏名"), String).ToString()
+                    furigana = myReader("利用者氏名").ToString()
             End Select
 
             Me.lbl_Furigana.Text = furigana
@@ -691,6 +692,10 @@ Public Class frm_25_Kojinn
             txt_SeitoNo.Focus()
         End If
 
+        Catch ex As Exception
+            Seito_No = 0
+            MessageBox.Show(ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Stop)
+        Finally
         'データベースを閉じる
         If Not (myReader Is Nothing) Then
             myReader.Close()
@@ -699,6 +704,7 @@ Public Class frm_25_Kojinn
         If Not (Connection1 Is Nothing) Then
             Connection1.Close()
         End If
+        End Try
     End Sub
     Private Function CreateKojinRireki _
     (ByVal IN_Connection As String) As Boolean
@@ -943,6 +949,7 @@ Public Class frm_25_Kojinn
             Return True
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Stop)
             Return False
         Finally
             'データベースを閉じる
@@ -1041,6 +1048,7 @@ Public Class frm_25_Kojinn
             Return True
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Stop)
             Return False
         Finally
             'データベースを閉じる
@@ -1146,6 +1154,7 @@ Public Class frm_25_Kojinn
             Return True
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Stop)
             Return False
         Finally
             'データベースを閉じる
