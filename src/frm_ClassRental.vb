@@ -51,6 +51,7 @@ Public Class frm_ClassRental
                 End If
 
             End While
+            xmlCon.Close()
         End If
         ' SpJr.XML 内部パス取得 End
 
@@ -104,6 +105,8 @@ Public Class frm_ClassRental
                 cmb_Class.Items.AddRange(New Object() {CStr(r("学科グループ")) & " - " & CStr(r("学年グループ")) & " 年 " & CStr(r("クラスグループ")) & " 組 "})
             End If
         Loop
+        r.Close()
+        Cn.Close()
         cmb_Class.SelectedIndex = 0 'コンボボックス初期表示
     End Sub
 
@@ -180,10 +183,12 @@ Public Class frm_ClassRental
                     Me.Close()
                 End If
                 ' A 10-character code matching neither mode code is swallowed with no effect.
+                txt_BarCode.Text = ""
                 e.Handled = True
                 Exit Sub
             Else
                 Me.SelectNextControl(Me.ActiveControl, True, True, True, True)
+                txt_BarCode.Text = ""
                 e.Handled = True
             End If
         Else
