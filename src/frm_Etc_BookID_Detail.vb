@@ -167,7 +167,7 @@ Public Class frm_Etc_BookID_Detail
         SQL &= "ISNULL(Ｔ＿図書詳細.出版社,'　') AS 出版社, "
         SQL &= "ISNULL(Ｔ＿図書詳細.版年,0) AS 出版年, "
         SQL &= "ISNULL(Ｔ＿図書詳細.頁数,'　') AS 頁数, "
-        SQL &= "ISNULL(Ｔ＿図書詳細.本体価格,'　') AS 本体価格, "
+        SQL &= "ISNULL(Ｔ＿図書詳細.本体価格,'0') AS 本体価格, "
         SQL &= "ISNULL(Ｔ＿図書詳細.ISBN,'　') AS ISBN, "
         SQL &= "ISNULL(Ｔ＿図書詳細.内容紹介,'　') AS 内容紹介, "
         SQL &= "ISNULL(Ｔ＿図書詳細.件名,'　') AS 件名 "
@@ -234,6 +234,7 @@ Public Class frm_Etc_BookID_Detail
             If con Is Nothing = False Then
                 con.Close()
             End If
+            MessageBox.Show("図書詳細情報の取得中にエラーが発生しました。" & vbCrLf & ex.Message)
             GetBookInfo1 = False
         Finally
             If rd Is Nothing = False Then
@@ -354,6 +355,7 @@ Public Class frm_Etc_BookID_Detail
             If con Is Nothing = False Then
                 con.Close()
             End If
+            MessageBox.Show("所蔵情報の取得中にエラーが発生しました。" & vbCrLf & ex.Message)
             GetBookInfo2 = False
         Finally
             If rd Is Nothing = False Then
