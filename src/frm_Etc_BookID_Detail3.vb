@@ -156,6 +156,7 @@ Public Class frm_Etc_BookID_Detail3
             SQLtxt += "ISNULL(Ｔ＿図書詳細.件名,'　') AS 件名 "
             SQLtxt += "FROM Ｔ＿図書詳細 "
             SQLtxt += "WHERE Ｔ＿図書詳細.ID=@ID "
+            Dim HTML_START As String = HTML_WK
             Try
                 Cn.ConnectionString = Connection
                 CM.Connection = Cn
@@ -212,6 +213,7 @@ Public Class frm_Etc_BookID_Detail3
                 If Not Cn Is Nothing Then
                     Cn.Close()
                 End If
+                HTML_WK = HTML_START
                 GetBookInfo1 = False
             Finally
                 If Not Dr Is Nothing Then
