@@ -574,7 +574,7 @@ Partial Public Class frm_Etc_Yoyaku
       strSQL = strSQL & "ISNULL(Ｔ＿図書詳細.書名,'')AS 書名, "
       strSQL = strSQL & "('" & Replace(ImagePath, "'", "''") & "Delete.jpg') AS 取消, "
       strSQL = strSQL & "ISNULL(Ｔ＿利用者.ふりがな,'')AS ふりがな, "
-      strSQL = strSQL & "Ｔ＿利用者.性別 "
+      strSQL = strSQL & "ISNULL(Ｔ＿利用者.性別,'') AS 性別 "
       strSQL = strSQL & "FROM (Ｔ＿図書 INNER JOIN "
       strSQL = strSQL & "(Ｔ＿予約 LEFT JOIN Ｔ＿利用者 ON Ｔ＿予約.生徒番号 = Ｔ＿利用者.利用者番号) ON Ｔ＿図書.ID = Ｔ＿予約.ID) "
       strSQL = strSQL & "INNER JOIN Ｔ＿図書詳細 ON Ｔ＿予約.ID = Ｔ＿図書詳細.ID "
