@@ -337,7 +337,7 @@ Partial Public Class frm_Etc_Yoyaku
                 sql &= "('')AS 学年, "
                 sql &= "('****')AS クラス, "
                 sql &= "('')AS 出席番号 "
-                sql &= "FROM ((Ｔ＿予約 INNER JOIN Ｔ＿生徒 ON Ｔ＿予約.生徒番号 = Ｔ＿利用者.利用者番号) "
+                sql &= "FROM ((Ｔ＿予約 INNER JOIN Ｔ＿利用者 ON Ｔ＿予約.生徒番号 = Ｔ＿利用者.利用者番号) "
                 sql &= "INNER JOIN Ｔ＿図書詳細 ON Ｔ＿予約.ID = Ｔ＿図書詳細.ID) "
                 sql &= "INNER JOIN Ｔ＿図書 ON Ｔ＿図書詳細.ID = Ｔ＿図書.ID "
                 sql &= "WHERE Ｔ＿図書.登録番号 = @登録番号 "
@@ -348,11 +348,7 @@ Partial Public Class frm_Etc_Yoyaku
                 sql &= "ISNULL(Ｔ＿図書詳細.書名,''), "
                 sql &= "ISNULL(Ｔ＿図書.請求番号,''), "
                 sql &= "Ｔ＿利用者.利用者氏名, "
-                sql &= "Ｔ＿利用者.利用者番号, "
-                sql &= "学科, "
-                sql &= "学年, "
-                sql &= "クラス, "
-                sql &= "出席番号 "
+                sql &= "Ｔ＿利用者.利用者番号 "
 
                 sql &= "ORDER BY Ｔ＿予約.予約日 DESC,"
                 sql &= "Ｔ＿予約.ID ASC"
@@ -363,9 +359,9 @@ Partial Public Class frm_Etc_Yoyaku
                 sql &= "ISNULL(Ｔ＿図書詳細.書名,'') AS 書名, "
                 sql &= "ISNULL(Ｔ＿図書.請求番号,'') AS 請求番号, "
                 sql &= "ISNULL(Ｔ＿利用者.利用者氏名,'') As 生徒氏名, "
-                sql &= "Ｔ＿利用者.利用者番号,"
+                sql &= "Ｔ＿利用者.利用者番号 AS 生徒番号,"
                 sql &= "ISNULL(Ｔ＿利用者.利用者名,'')AS 学科 "
-                sql &= "FROM ((Ｔ＿予約 INNER JOIN Ｔ＿生徒 ON Ｔ＿予約.生徒番号 = Ｔ＿生徒.生徒番号) "
+                sql &= "FROM ((Ｔ＿予約 INNER JOIN Ｔ＿利用者 ON Ｔ＿予約.生徒番号 = Ｔ＿利用者.利用者番号) "
                 sql &= "INNER JOIN Ｔ＿図書詳細 ON Ｔ＿予約.ID = Ｔ＿図書詳細.ID) "
                 sql &= "INNER JOIN Ｔ＿図書 ON Ｔ＿図書詳細.ID = Ｔ＿図書.ID "
                 sql &= "WHERE Ｔ＿図書.登録番号 = @登録番号 "
@@ -405,7 +401,7 @@ Partial Public Class frm_Etc_Yoyaku
                                     CInt(oDataReader.Item("ID")), _
                                     CStr(oDataReader.Item("書名")), _
                                     CStr(oDataReader.Item("請求番号")), _
-                                    CDbl(oDataReader.Item("生徒番号")), _
+                                    Val(oDataReader.Item("生徒番号")), _
                                     CStr(oDataReader.Item("生徒氏名")), _
                                     CStr(oDataReader.Item("学科")), _
                                     "", False)
@@ -415,8 +411,9 @@ Partial Public Class frm_Etc_Yoyaku
                 End While
 
             Catch ex As Exception
-                ' On a query error the list is left empty or partly filled with no message;
+                ' On a query error the message is shown and the list is left empty or partly filled;
                 ' Finally still closes the reader and connection.
+                MessageBox.Show(ex.ToString)
                 Exit Sub
 
             Finally
@@ -483,14 +480,16 @@ Partial Public Class frm_Etc_Yoyaku
         If OwnerFormName = "frm_14_Search" Then
             sql &= CStr(Id) & ","
         Else
-            sql &= CInt(BookCODE_ID()) & ","
+            Dim BookCodeId As Integer = CInt(BookCODE_ID())
+            If BookCodeId = 0 Then Exit Sub
+            sql &= CStr(BookCodeId) & ","
         End If
         sql &= CStr(SeitoNo) & ")"
 
         oConn.ConnectionString = Connection
         oCommand.Connection = oConn
         ' The connection is opened outside Try, so a failed open reaches the caller. An insert
-        ' error shows no message, and the fields are still cleared and the list refreshed.
+        ' error shows a message and leaves the fields and the list as they are.
         oConn.Open()
         Try
             'コマンドの設定
@@ -498,7 +497,8 @@ Partial Public Class frm_Etc_Yoyaku
             oCommand.ExecuteNonQuery()
             oCommand.Parameters.Clear()
         Catch ex As Exception
-
+            MessageBox.Show(ex.ToString)
+            Exit Sub
         Finally
             If Not (oConn Is Nothing) Then oConn.Close()
         End Try
@@ -574,7 +574,7 @@ Partial Public Class frm_Etc_Yoyaku
                 oConn.Close()
             End If
 
-            BookCODE_ID = CDbl(ex.Message)
+            MessageBox.Show(ex.ToString)
 
         Finally
             If Not (oDataReader Is Nothing) Then
@@ -611,9 +611,8 @@ Partial Public Class frm_Etc_Yoyaku
             oCommand.Parameters("@予約日").Value = dtNow.ToString
 
             oCommand.Parameters.Add( _
-                New SqlParameter("@ID", SqlDbType.SmallInt))
-            ' A SmallInt parameter holds only -32768 to 32767, so larger IDs cannot be stored
-            ' through it.
+                New SqlParameter("@ID", SqlDbType.Int))
+            ' An Int parameter holds the full range of the detail ID.
             oCommand.Parameters("@ID").Value = CInt(BookCODE_ID())
 
             oCommand.Parameters.Add( _
@@ -624,7 +623,8 @@ Partial Public Class frm_Etc_Yoyaku
             oCommand.ExecuteNonQuery()
             oCommand.Parameters.Clear()
         Catch ex As Exception
-
+            oCommand.Parameters.Clear()
+            MessageBox.Show(ex.ToString)
         Finally
             If Not (oConn Is Nothing) Then oConn.Close()
         End Try
