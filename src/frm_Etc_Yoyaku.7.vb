@@ -23,6 +23,7 @@ Partial Public Class frm_Etc_Yoyaku
 #Region "フォームイベント"
     Private Sub txt_Code_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txt_Code.Validating
         Dim sCode As String = ""
+        Dim bTyped As Boolean = txt_Code.Modified
         Dim ens As System.Text.Encoding
         'キュート対応
         If m_bOthersGuestNo1 = True Then
@@ -47,11 +48,12 @@ Partial Public Class frm_Etc_Yoyaku
             txt_Code.Text = Mid(txt_Code.Text, 1, 10)
         End If
         If Len(txt_Code.Text) > 0 Then
-            If CD_FLG2 = True Then
+            If CD_FLG2 = True And bTyped Then
                 Cute_Len = Len(txt_Code.Text)
                 ' Same order as the Enter handler: the 10-character cap comes first, then the last
                 ' character is dropped. The length check keeps Mid from getting a negative length.
                 txt_Code.Text = Mid(txt_Code.Text, 1, Cute_Len - 1)
+                txt_Code.Modified = False
             End If
         End If
         If txt_Code.Text.Trim.Length = 0 Then
@@ -90,7 +92,11 @@ Partial Public Class frm_Etc_Yoyaku
         ' bytes. The test is > 9, so a code of exactly 10 bytes is rewritten unchanged and the
         ' caret moves to the end.
         If ens.GetByteCount(txt_Code.Text) > 9 Then
-            txt_Code.Text = New String(ens.GetChars(ens.GetBytes(txt_Code.Text), 0, 10))
+            Dim sCut As String = txt_Code.Text
+            Do While ens.GetByteCount(sCut) > 10
+                sCut = sCut.Substring(0, sCut.Length - 1)
+            Loop
+            txt_Code.Text = sCut
             txt_Code.SelectionStart = Len(txt_Code.Text)
         End If
         If e.KeyChar = ChrW(Keys.Enter) Then
@@ -131,6 +137,7 @@ Partial Public Class frm_Etc_Yoyaku
                         If CD_FLG2 = True Then
                             Cute_Len = Len(txt_Code.Text)
                             txt_Code.Text = Mid(txt_Code.Text, 1, Cute_Len - 1)
+                            txt_Code.Modified = False
                         End If
                     End If
                     sBarCode = ""
@@ -651,6 +658,7 @@ Partial Public Class frm_Etc_Yoyaku
                 If Not oConn Is Nothing Then
                     oConn.Close()
                 End If
+                Exit Sub
             End If
 
             Do Until Not oDataReader.Read()
@@ -687,6 +695,7 @@ Partial Public Class frm_Etc_Yoyaku
                 LV_User.Items(0).Selected = True
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         Finally
             If Not oDataReader Is Nothing Then
                 oDataReader.Close()
