@@ -61,7 +61,7 @@ Partial Public Class frm_Etc_Yoyaku
                 ' next step is the book search.
                 If lbl_BookCode1.Text.Trim <> "" Then
                     txt_Code.Focus()
-                    System.Windows.Forms.SendKeys.Send(CStr(13))
+                    System.Windows.Forms.SendKeys.Send("{ENTER}")
                 Else
                     but_BookSearch.Focus()
                 End If
