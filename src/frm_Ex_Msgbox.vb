@@ -21,7 +21,7 @@ Public Class frm_Ex_Msgbox
 
     Public Property SetMsg() As String
         Get
-            SetMsg = SetMsg
+            Return StrMsg
         End Get
         Set(ByVal MsgSet As String)
             StrMsg = MsgSet
@@ -31,7 +31,7 @@ Public Class frm_Ex_Msgbox
 
     Public Property SetMsgType() As Integer
         Get
-            SetMsgType = SetMsgType
+            Return MsgType
         End Get
         Set(ByVal MsgTypeSet As Integer)
             MsgType = MsgTypeSet
@@ -46,9 +46,18 @@ Public Class frm_Ex_Msgbox
 
         ' The button images are read from the images folder at load. A missing file throws there
         ' and the dialog does not open.
+        Dim OldImg As System.Drawing.Image = Btn_OK.Image
         Btn_OK.Image = System.Drawing.Image.FromFile(System.Windows.Forms.Application.StartupPath & "\images\Button_OK.bmp")
+        If OldImg IsNot Nothing Then OldImg.Dispose()
+        OldImg = Btn_Quit.Image
         Btn_Quit.Image = System.Drawing.Image.FromFile(System.Windows.Forms.Application.StartupPath & "\images\Button_Cancel.bmp")
+        If OldImg IsNot Nothing Then OldImg.Dispose()
 
+    End Sub
+
+    Private Sub frm_Ex_Msgbox_Disposed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        If Btn_OK.Image IsNot Nothing Then Btn_OK.Image.Dispose()
+        If Btn_Quit.Image IsNot Nothing Then Btn_Quit.Image.Dispose()
     End Sub
 
     ''' <summary>
