@@ -150,7 +150,7 @@ Public Class frm_Etc_BookID_Detail3
             ' A null year comes back as 0, which the year check below turns into an empty cell.
             SQLtxt += "ISNULL(Ｔ＿図書詳細.版年,0) AS 出版年, "
             SQLtxt += "ISNULL(Ｔ＿図書詳細.頁数,'　') AS 頁数, "
-            SQLtxt += "ISNULL(Ｔ＿図書詳細.本体価格,'　') AS 本体価格, "
+            SQLtxt += "ISNULL(Ｔ＿図書詳細.本体価格,'0') AS 本体価格, "
             SQLtxt += "ISNULL(Ｔ＿図書詳細.ISBN,'　') AS ISBN, "
             SQLtxt += "ISNULL(Ｔ＿図書詳細.内容紹介,'　') AS 内容紹介, "
             SQLtxt += "ISNULL(Ｔ＿図書詳細.件名,'　') AS 件名 "
