@@ -30,7 +30,6 @@ Partial Public Class frm_13_Search
                 txt_start1.Visible = False
                 lbl_start.Visible = False
                 txt_start1.ImeMode = Windows.Forms.ImeMode.Off
-                txt_start2.ImeMode = Windows.Forms.ImeMode.Off
 
             ' Numeric fields show lbl_3 next to a narrower 144-wide text box and turn the IME off.
             Case Is = "登録番号", "出版年", "頁数", "大きさ", "本体価格", "受入金額", "除籍番号", "未点検回数"
@@ -78,7 +77,6 @@ Partial Public Class frm_13_Search
                 cob_start1.Width = 200
                 lbl_start.Visible = True
                 txt_start1.ImeMode = Windows.Forms.ImeMode.KatakanaHalf
-                txt_start2.ImeMode = Windows.Forms.ImeMode.KatakanaHalf
 
             ' ISBN uses the wide text box with the IME off, so typed characters go in without kana
             ' conversion.
@@ -93,7 +91,6 @@ Partial Public Class frm_13_Search
                 cob_start1.Width = 200
                 lbl_start.Visible = True
                 txt_start1.ImeMode = Windows.Forms.ImeMode.Off
-                txt_start2.ImeMode = Windows.Forms.ImeMode.Off
 
             ' Any field name not matched above is treated as free text with Hiragana input.
             Case Else
@@ -106,7 +103,6 @@ Partial Public Class frm_13_Search
                 cob_start1.Width = 200
                 lbl_start.Visible = True
                 txt_start1.ImeMode = Windows.Forms.ImeMode.Hiragana
-                txt_start2.ImeMode = Windows.Forms.ImeMode.Hiragana
 
         End Select
 

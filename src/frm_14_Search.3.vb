@@ -29,7 +29,6 @@ Partial Public Class frm_14_Search
                 txt_start1.ImeMode = System.Windows.Forms.ImeMode.Off  '検索開始１
                 ' Choosing a field in row 1 also sets row 2's input mode. A later choice in
                 ' cob_item2 sets it again.
-                txt_start2.ImeMode = System.Windows.Forms.ImeMode.Off  '検索開始２
 
             ' Numeric and code fields open with the IME off, so digits are typed directly.
             Case "登録番号", "出版年", "頁数", "大きさ", "本体価格", "受入金額", "除籍番号", "未点検回数"
@@ -43,7 +42,6 @@ Partial Public Class frm_14_Search
                 lbl_start.Visible = True    '検索開始１・検索開始２ラベル
                 'キーボード入力のモードを遷移先入力に設定
                 txt_start1.ImeMode = System.Windows.Forms.ImeMode.Off  '検索開始１
-                txt_start2.ImeMode = System.Windows.Forms.ImeMode.Off  '検索開始２
 
             ' Only txt_Date1's input mode is set here, because txt_start1 is hidden. The width is
             ' still set so it is ready if another field is picked later.
@@ -85,7 +83,6 @@ Partial Public Class frm_14_Search
                 lbl_start.Visible = True    '検索開始１・検索開始２ラベル
                 'キーボード入力のモードを遷移先入力に設定
                 txt_start1.ImeMode = System.Windows.Forms.ImeMode.KatakanaHalf '検索開始１
-                txt_start2.ImeMode = System.Windows.Forms.ImeMode.KatakanaHalf '検索開始２
 
             Case "ISBN"
                 '非表示
@@ -99,7 +96,6 @@ Partial Public Class frm_14_Search
                 lbl_start.Visible = True    '検索開始１・検索開始２ラベル
                 'キーボード入力のモードを遷移先入力に設定
                 txt_start1.ImeMode = System.Windows.Forms.ImeMode.Off  '検索開始１
-                txt_start2.ImeMode = System.Windows.Forms.ImeMode.Off  '検索開始２
 
             ' This catches any text not listed above, including titles and subjects, and opens
             ' with hiragana input.
@@ -114,7 +110,6 @@ Partial Public Class frm_14_Search
                 lbl_start.Visible = True    '検索開始１・検索開始２ラベル
                 'キーボード入力のモードを遷移先入力に設定
                 txt_start1.ImeMode = System.Windows.Forms.ImeMode.Hiragana  '検索開始１
-                txt_start2.ImeMode = System.Windows.Forms.ImeMode.Hiragana  '検索開始２
 
         End Select
     End Sub
