@@ -687,7 +687,7 @@ Partial Public Class frm_Etc_Yoyaku
                 ' The sub-item order must match the headers in Create_LV_User. LV_User_Click reads
                 ' index 5 as the name, index 6 as the code, and indexes 1 to 3 as grade, class and
                 ' number.
-                LV_User.Items.Add(New ListViewItem(New String() {CStr(oDataReader.Item("学科")), CStr(oDataReader.Item("学年")), CStr(oDataReader.Item("クラス")), CStr(oDataReader.Item("出席番号")), CStr(oDataReader.Item("性別_男女")), sSeitoName, CStr(oDataReader.Item("生徒番号"))}))
+                LV_User.Items.Add(New ListViewItem(New String() {oDataReader.Item("学科").ToString, oDataReader.Item("学年").ToString, oDataReader.Item("クラス").ToString, oDataReader.Item("出席番号").ToString, CStr(oDataReader.Item("性別_男女")), sSeitoName, CStr(oDataReader.Item("生徒番号"))}))
             Loop
             'ListViewのSelectedIndexを変更
             If LV_User.Items.Count > 0 Then
