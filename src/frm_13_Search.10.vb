@@ -83,10 +83,7 @@ Partial Public Class frm_13_Search
                 txt_start3.ImeMode = ImeMode.Hiragana '日本語入力に設定
                 Dim objEncode As Encoding = Encoding.GetEncoding("Shift_Jis")
                 If objEncode.GetByteCount(txt_start3.Text) > 254 Then
-                    txt_start3.Text = _
-                        objEncode.GetChars( _
-                        objEncode.GetBytes(txt_start3.Text) _
-                        , 0, 254)
+                    txt_start3.Text = CutByBytes(txt_start3.Text, objEncode, 254)
                     '文字数を超える場合、超えた文字を除外する
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
@@ -183,10 +180,7 @@ Partial Public Class frm_13_Search
                 ' This is the largest cap: 499 bytes plus the pending key, so 500 single-byte or
                 ' about 250 full-width characters.
                 If objEncode.GetByteCount(txt_start3.Text) > 499 Then
-                    txt_start3.Text = _
-                        objEncode.GetChars( _
-                        objEncode.GetBytes(txt_start3.Text) _
-                        , 0, 499)
+                    txt_start3.Text = CutByBytes(txt_start3.Text, objEncode, 499)
                     '文字数を超える場合、超えた文字を除外する
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If

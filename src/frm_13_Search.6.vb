@@ -242,7 +242,7 @@ Partial Public Class frm_13_Search
                 txt_start1.ImeMode = System.Windows.Forms.ImeMode.Hiragana
                 sjisEnc = System.Text.Encoding.GetEncoding("Shift_Jis")
                 If sjisEnc.GetByteCount(txt_start1.Text) > 499 Then
-                    txt_start1.Text = sjisEnc.GetChars(sjisEnc.GetBytes(txt_start1.Text), 0, 499)
+                    txt_start1.Text = CutByBytes(txt_start1.Text, sjisEnc, 499)
                     txt_start1.SelectionStart = Len(txt_start1.Text)
                 End If
 

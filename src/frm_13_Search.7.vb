@@ -151,7 +151,7 @@ Partial Public Class frm_13_Search
                 ' This branch trims to exactly the tested limit of 499 bytes. Other branches test
                 ' one below the byte count they keep.
                 If sjis.GetByteCount(txt_start1.Text) > 499 Then
-                    txt_start1.Text = New String(sjis.GetChars(sjis.GetBytes(txt_start1.Text), 0, 499))
+                    txt_start1.Text = CutByBytes(txt_start1.Text, sjis, 499)
                     txt_start1.SelectionStart = Len(txt_start1.Text)
                 End If
             Case "備考", "付記"

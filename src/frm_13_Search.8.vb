@@ -72,7 +72,7 @@ Partial Public Class frm_13_Search
                 ' one byte and full-width kana and kanji take two, so 254 bytes hold 254
                 ' half-width or 127 full-width characters.
                 If SJIS.GetByteCount(txt_start2.Text) > 254 Then
-                    txt_start2.Text = SJIS.GetChars(SJIS.GetBytes(txt_start2.Text), 0, 254)
+                    txt_start2.Text = CutByBytes(txt_start2.Text, SJIS, 254)
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
 

@@ -120,7 +120,11 @@ Partial Public Class frm_14_Search
         End If
         Dim sjis As Encoding = Encoding.GetEncoding("Shift_Jis")
         If iMax > 0 AndAlso sjis.GetByteCount(txt_start3.Text) > iMax Then
-            txt_start3.Text = New String(sjis.GetChars(sjis.GetBytes(txt_start3.Text), 0, iMax))
+            Dim sCut As String = txt_start3.Text
+            Do While sjis.GetByteCount(sCut) > iMax
+                sCut = sCut.Substring(0, sCut.Length - 1)
+            Loop
+            txt_start3.Text = sCut
             txt_start3.SelectionStart = Len(txt_start3.Text)
         End If
     End Sub

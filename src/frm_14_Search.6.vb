@@ -58,7 +58,11 @@ Partial Public Class frm_14_Search
             Case "書名", "副書名", "叢書名", "著者名"
                 Dim enc0 As Encoding = Encoding.GetEncoding("Shift_Jis")
                 If enc0.GetByteCount(Me.txt_start1.Text) > 254 Then
-                    Me.txt_start1.Text = enc0.GetChars(enc0.GetBytes(Me.txt_start1.Text), 0, 255)
+                    Dim sCut As String = Me.txt_start1.Text
+                    Do While enc0.GetByteCount(sCut) > 255
+                        sCut = sCut.Substring(0, sCut.Length - 1)
+                    Loop
+                    Me.txt_start1.Text = sCut
                     Me.txt_start1.SelectionStart = Len(Me.txt_start1.Text)
                 End If
             Case "書名ヨミ", "副書名ヨミ", "叢書名ヨミ", "著者名ヨミ" 'char(255)

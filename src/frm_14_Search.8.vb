@@ -157,7 +157,11 @@ Partial Public Class frm_14_Search
                 ' This limit keeps 499 bytes, while the other limits here keep one byte more than
                 ' the number checked.
                 If sjis.GetByteCount(txt_start2.Text) > 499 Then
-                    txt_start2.Text = sjis.GetChars(sjis.GetBytes(txt_start2.Text), 0, 499)
+                    Dim sCut As String = txt_start2.Text
+                    Do While sjis.GetByteCount(sCut) > 499
+                        sCut = sCut.Substring(0, sCut.Length - 1)
+                    Loop
+                    txt_start2.Text = sCut
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
 

@@ -195,7 +195,11 @@ Partial Public Class frm_14_Search
                 'バイト数の取得
                 If byte_start12.GetByteCount(txt_start3.Text) > 499 Then
                     'バイト数を超えていたら超えた文字を取り除く
-                    txt_start3.Text = New String(byte_start12.GetChars(byte_start12.GetBytes(txt_start3.Text), 0, 499))
+                    Dim sCut As String = txt_start3.Text
+                    Do While byte_start12.GetByteCount(sCut) > 499
+                        sCut = sCut.Substring(0, sCut.Length - 1)
+                    Loop
+                    txt_start3.Text = sCut
                     'カーソルを最後尾に移動
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
