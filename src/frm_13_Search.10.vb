@@ -155,7 +155,7 @@ Partial Public Class frm_13_Search
             ' ISBN takes any key, so hyphens can be typed; the cap works out to 15 characters.
             Case "ISBN"
                 Dim objEncode As Encoding = Encoding.GetEncoding("Shift_Jis")
-                If objEncode.GetByteCount(txt_start3.Text) > 14 Then
+                If objEncode.GetByteCount(txt_start3.Text) > 14 AndAlso e.KeyChar <> vbBack Then
                     txt_start3.Text = _
                         objEncode.GetChars( _
                         objEncode.GetBytes(txt_start3.Text) _

@@ -225,7 +225,7 @@ Partial Public Class frm_13_Search
             Case "ISBN"
                 '14バイトで入力
                 sjisEnc = System.Text.Encoding.GetEncoding("Shift_Jis")
-                If sjisEnc.GetByteCount(txt_start1.Text) > 14 Then
+                If sjisEnc.GetByteCount(txt_start1.Text) > 14 AndAlso e.KeyChar <> vbBack Then
                     txt_start1.Text = sjisEnc.GetChars(sjisEnc.GetBytes(txt_start1.Text), 0, 14)
                     txt_start1.SelectionStart = Len(txt_start1.Text)
                 End If

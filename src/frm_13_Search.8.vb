@@ -155,7 +155,7 @@ Partial Public Class frm_13_Search
 
                 Dim SJIS As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_Jis")
 
-                If SJIS.GetByteCount(txt_start2.Text) > 14 Then
+                If SJIS.GetByteCount(txt_start2.Text) > 14 AndAlso e.KeyChar <> ControlChars.Back Then
                     txt_start2.Text = SJIS.GetChars(SJIS.GetBytes(txt_start2.Text), 0, 14)
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If

@@ -376,7 +376,7 @@ Partial Public Class frm_14_Search
             Case "ISBN"
                 Dim enc As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_Jis")
                 'バイト数の取得
-                If enc.GetByteCount(txt_start1.Text) > 14 Then
+                If enc.GetByteCount(txt_start1.Text) > 14 AndAlso e.KeyChar <> vbBack Then
                     '最大バイト数を超えている場合は最大バイト数まで減らす
                     txt_start1.Text = New String(enc.GetChars(enc.GetBytes(txt_start1.Text), 0, 14))
                     '切り捨て後のデータでカーソル位置調整

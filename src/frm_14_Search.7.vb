@@ -166,7 +166,7 @@ Partial Public Class frm_14_Search
                 '----------------------------------
                 response = Encoding.GetEncoding("Shift_Jis")
                 ' This follows the same pattern as above, so an ISBN value can reach 15 bytes.
-                If response.GetByteCount(txt_start2.Text) > 14 Then
+                If response.GetByteCount(txt_start2.Text) > 14 AndAlso e.KeyChar <> ControlChars.Back Then
     
                     txt_start2.Text = New String(response.GetChars(response.GetBytes(txt_start2.Text), 0, 14))
                     txt_start2.SelectionStart = Len(txt_start2.Text)

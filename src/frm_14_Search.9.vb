@@ -164,7 +164,7 @@ Partial Public Class frm_14_Search
                 'バイト数チェック14バイト
                 Dim byte_start8 As Encoding = Encoding.GetEncoding("Shift_Jis")
                 'バイト数の取得
-                If byte_start8.GetByteCount(txt_start3.Text) > 14 Then
+                If byte_start8.GetByteCount(txt_start3.Text) > 14 AndAlso e.KeyChar <> vbBack Then
                     'バイト数を超えていたら超えた文字を取り除く
                     txt_start3.Text = New String(byte_start8.GetChars(byte_start8.GetBytes(txt_start3.Text), 0, 14))
                     'カーソルを最後尾に移動
