@@ -98,6 +98,7 @@ Partial Public Class frm_13_Search
 
 
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, "エラー")
             '接続を閉じる
             If SQLConnect IsNot Nothing Then SQLConnect.Close()
             CreateGrid_editingList = Err.Number
