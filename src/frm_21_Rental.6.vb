@@ -569,6 +569,7 @@ Partial Public Class frm_21_Rental
 
         ' Modal, so focus is reset only after the search dialog closes.
         hFormSearch.ShowDialog()
+        hFormSearch.Dispose()
 
         ' 初期化
         If Group_Code.Visible = True Then
