@@ -154,6 +154,7 @@ Partial Public Class frm_21_Rental
                 Else
                     ' This reload uses Select_Gequal. When neither the extension nor the undo
                     ' branch ran for this click, it is still 0 at this point.
+                    If Select_Gequal = 0 AndAlso m_strBeforeGuest <> "" Then Select_Gequal = m_strBeforeGuest
                     CreateRentalHistory(Select_Gequal)
                 End If
 
