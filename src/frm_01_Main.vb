@@ -425,13 +425,13 @@ Public Class frm_01_Main
             Return ""
          End If
 
-         ' Every ID 2 row is joined in 生徒番号 order, with no separator between rows. A null message
-         ' makes CStr throw, and the Catch turns that into an empty message.
+         ' Every ID 2 row is joined in 生徒番号 order, with no separator between rows. Null rows are
+         ' skipped, as in the lending screen's library message.
          Do While oDataReader.Read()
             If WorkString.Trim().Length <> 0 Then
                WorkString += ""
             End If
-            WorkString += CStr(oDataReader.Item("メッセージ")).ToString()
+            If Not oDataReader.Item("メッセージ") Is DBNull.Value Then WorkString += CStr(oDataReader.Item("メッセージ")).ToString()
          Loop
 
          StrMessage = WorkString
