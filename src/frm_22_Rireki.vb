@@ -1003,6 +1003,7 @@ Public Class frm_22_Rireki
 
             Return True
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
         Finally
             If oReader IsNot Nothing Then oReader.Close()
@@ -1147,6 +1148,7 @@ Public Class frm_22_Rireki
 
             Return True
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
         Finally
             If oReader IsNot Nothing Then oReader.Close()
