@@ -667,17 +667,17 @@ Partial Public Class frm_21_Rental
             EL = doc.DocumentElement
             ELW = CType(EL.FirstChild, System.Xml.XmlElement)
             ' The loop counts the root's children but walks ELW by NextSibling, and only the first
-            ' three children are used. Every child must be an element whose first child is a text
-            ' node. A comment or whitespace node between elements makes the cast to XmlElement
+            ' three children are used. Every child must be an element; an empty one reads as empty
+            ' text. A comment or whitespace node between elements makes the cast to XmlElement
             ' fail, and that failure is not an XmlException.
             For i = 0 To EL.ChildNodes.Count - 1
                 Select Case i
                     Case 0
-                        WAV1 = ELW.ChildNodes(0).Value
+                        WAV1 = ELW.InnerText
                     Case 1
-                        WAV2 = ELW.ChildNodes(0).Value
+                        WAV2 = ELW.InnerText
                     Case 2
-                        WAV3 = ELW.ChildNodes(0).Value
+                        WAV3 = ELW.InnerText
                 End Select
                 ELW = CType(ELW.NextSibling, System.Xml.XmlElement)
             Next i
