@@ -100,7 +100,7 @@ Partial Public Class frm_Etc_Yoyaku
                 Sql = Sql & "ISNULL(Ｔ＿図書詳細.書名,'')AS 書名, "
                 Sql = Sql & "('" & Replace(ImagePath, "'", "''") & "Delete.jpg') AS 取消, "
                 Sql = Sql & "ISNULL(Ｔ＿利用者.ふりがな,'')AS ふりがな, "
-                Sql = Sql & "Ｔ＿利用者.性別 "
+                Sql = Sql & "ISNULL(Ｔ＿利用者.性別,'') AS 性別 "
                 Sql = Sql & "FROM (Ｔ＿図書 INNER JOIN "
                 Sql = Sql & "(Ｔ＿予約 LEFT JOIN Ｔ＿利用者 ON Ｔ＿予約.生徒番号 = Ｔ＿利用者.利用者番号) ON Ｔ＿図書.ID = Ｔ＿予約.ID) "
                 Sql = Sql & "INNER JOIN Ｔ＿図書詳細 ON Ｔ＿予約.ID = Ｔ＿図書詳細.ID "
@@ -325,7 +325,7 @@ Partial Public Class frm_Etc_Yoyaku
             Sql = Sql & "ISNULL(Ｔ＿図書詳細.書名,'')AS 書名, "
             Sql = Sql & "('" & Replace(ImagePath, "'", "''") & "Delete.jpg') AS 取消, "
             Sql = Sql & "ISNULL(Ｔ＿利用者.ふりがな,'')AS ふりがな, "
-            Sql = Sql & "Ｔ＿利用者.性別 "
+            Sql = Sql & "ISNULL(Ｔ＿利用者.性別,'') AS 性別 "
             Sql = Sql & "FROM (Ｔ＿図書 INNER JOIN "
             Sql = Sql & "(Ｔ＿予約 LEFT JOIN Ｔ＿利用者 ON Ｔ＿予約.生徒番号 = Ｔ＿利用者.利用者番号) ON Ｔ＿図書.ID = Ｔ＿予約.ID) "
             Sql = Sql & "INNER JOIN Ｔ＿図書詳細 ON Ｔ＿予約.ID = Ｔ＿図書詳細.ID "
@@ -525,8 +525,8 @@ Partial Public Class frm_Etc_Yoyaku
             oCommand.Parameters.Add(New SqlParameter("@予約日", SqlDbType.DateTime))
             oCommand.Parameters("@予約日").Value = Day
 
-            ' SmallInt holds -32768 to 32767, so BookID must fit in that range.
-            oCommand.Parameters.Add(New SqlParameter("@ID", SqlDbType.SmallInt))
+            ' An Int parameter holds the full range of the detail ID.
+            oCommand.Parameters.Add(New SqlParameter("@ID", SqlDbType.Int))
             oCommand.Parameters("@ID").Value = BookID
 
             oCommand.Parameters.Add(New SqlParameter("@生徒番号", SqlDbType.Float))
@@ -573,7 +573,7 @@ Partial Public Class frm_Etc_Yoyaku
             oCommand.Parameters.Add(New SqlParameter("@予約日", SqlDbType.DateTime))
             oCommand.Parameters("@予約日").Value = Day
 
-            oCommand.Parameters.Add(New SqlParameter("@ID", SqlDbType.SmallInt))
+            oCommand.Parameters.Add(New SqlParameter("@ID", SqlDbType.Int))
             oCommand.Parameters("@ID").Value = BookID
 
             oCommand.Parameters.Add(New SqlParameter("@生徒番号", SqlDbType.Float))
