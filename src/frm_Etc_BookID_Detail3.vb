@@ -260,6 +260,7 @@ Public Class frm_Etc_BookID_Detail3
             SQLtxt += "WHERE Ｔ＿図書.ID=@ID "
             ' Copies are listed in ascending registration-number order.
             SQLtxt += "ORDER BY Ｔ＿図書.登録番号 ASC"
+            Dim HTML_START As String = HTML_WK
             Try
                 Cn.ConnectionString = Connection
                 CM.Connection = Cn
@@ -341,6 +342,7 @@ Public Class frm_Etc_BookID_Detail3
                 If Not Cn Is Nothing Then
                     Cn.Close()
                 End If
+                HTML_WK = HTML_START
                 GetBookInfo2 = False
             Finally
                 If Not Dr Is Nothing Then
