@@ -268,6 +268,11 @@ Public Class SearchTests
             f.lbl_BookCode1.Text = "6001"
             Run(Sub() f.Show())
             Assert.Equal("ぬらりの森", f.txt_BookName.Text)
+            ' A name and Enter list the pupils it matches (this one has no 出席番号).
+            Run(Sub() f.txt_Name.Focus())
+            f.txt_Name.Text = "一郎"
+            Key(f, "Return")
+            Assert.Equal({"601"}, f.LV_User.Items.Cast(Of ListViewItem)().Select(Function(i) i.SubItems(6).Text))
             Run(Sub() f.txt_Code.Focus())
             Type(f, "601")
             Assert.Equal(1, Query("SELECT * FROM Ｔ＿予約 WHERE ID = 6001 AND 生徒番号 = 601").Rows.Count)
@@ -331,9 +336,9 @@ Public Class SearchTests
             Run(Sub() form.Show())
             form.txt_Syomei.Text = "ぬらり"
             Run(Sub() form.but_search.PerformClick())
-            ' The count runs through the SQL Server connection; the list's own SQL (Jet IIF(ISNULL(x)),
-            ' columns missing from GROUP BY) is refused by SQL Server and stays so.
+            ' The count runs through the SQL Server connection, and the list shows both books.
             Assert.Equal(2, CInt(GetPrivate(form, "Rec_Count")))
+            Assert.Equal("本のかず　-　[ 1 / 2 ]", form.Grid_Search.CaptionText)
             CallPrivate(form, "but_Clear_Click", form.but_Clear, EventArgs.Empty)
             Assert.Equal("", form.txt_Syomei.Text)
             Assert.Equal("本のかず　-　[なし]", form.Grid_Search.CaptionText)
