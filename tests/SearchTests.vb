@@ -112,6 +112,7 @@ Public Class SearchTests
             Press(form, "ぬぬぬ")
             Run(Sub() form.but_search.PerformClick())
             Assert.True(WasShown("じょうけんにあう本は、ありません"))
+            Assert.Equal("0さつ", form.Label9.Text)
         Finally
             If form IsNot Nothing Then form.Close()
             Clean()
