@@ -428,10 +428,7 @@ Public Class frm_01_Main
          ' Every ID 2 row is joined in 生徒番号 order, with no separator between rows. Null rows are
          ' skipped, as in the lending screen's library message.
          Do While oDataReader.Read()
-            If WorkString.Trim().Length <> 0 Then
-               WorkString += ""
-            End If
-            If Not oDataReader.Item("メッセージ") Is DBNull.Value Then WorkString += CStr(oDataReader.Item("メッセージ")).ToString()
+            If Not oDataReader.Item("メッセージ") Is DBNull.Value Then WorkString += CStr(oDataReader.Item("メッセージ"))
          Loop
 
          StrMessage = WorkString

@@ -502,13 +502,12 @@ Partial Public Class frm_21_Rental
 
             While dr.Read
 
-                If MSG.Trim.Length <> 0 Then MSG &= ""
 
                 '2010.09.24 null処理追加
                 If dr("メッセージ") Is DBNull.Value Then
                 Else
                     ' NULL rows are skipped instead of failing the whole read.
-                    MSG &= CStr(dr("メッセージ")).ToString
+                    MSG &= CStr(dr("メッセージ"))
                 End If
 
             End While
@@ -591,9 +590,8 @@ Partial Public Class frm_21_Rental
 
             While dr.Read
 
-                If MSG.Trim.Length <> 0 Then MSG &= ""
                 ' NULL rows are skipped instead of failing the whole read.
-                If Not dr("メッセージ") Is DBNull.Value Then MSG &= CStr(dr("メッセージ")).ToString
+                If Not dr("メッセージ") Is DBNull.Value Then MSG &= CStr(dr("メッセージ"))
 
             End While
 
