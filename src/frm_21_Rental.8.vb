@@ -244,7 +244,7 @@ Partial Public Class frm_21_Rental
                                 Mssage.Text = m_LOCAL_MSG(14)    'LOCAL_MSG
                                 Call Chenge_Color(2)
 
-                                clsCommon2.WriteTraceLog(NotFoundGuest & "-" & "該当する利用者がいません。".ToString.ToString(), Nothing)
+                                clsCommon2.WriteTraceLog(NotFoundGuest & "-" & "該当する利用者がいません。", Nothing)
 
 
                                 txt_GuestCode.Text = ""
