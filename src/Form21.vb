@@ -1,9 +1,6 @@
 Public Class Form21
 
-    ''' <summary>
-    ''' Handles clause binds this to Form21's Load; the name Form2_Load has no effect.
-    ''' </summary>
-    Private Sub Form2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Form21_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '背景画像のpictureboxの場合
         Dim mapGraphics As Graphics = PB_Map.CreateGraphics
         mapGraphics.Dispose()
