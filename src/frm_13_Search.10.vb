@@ -63,7 +63,7 @@ Partial Public Class frm_13_Search
                 ' With the pending key added after the cut, these fields hold up to 255
                 ' single-byte characters, or about 127 full-width ones.
                 If objEncode.GetByteCount(txt_start3.Text) > 254 Then
-                    txt_start3.Text = CutByBytes(txt_start3.Text, objEncode, 254)
+                    txt_start3.Text = MC.Str.CutByBytes(txt_start3.Text, objEncode, 254)
                     '文字数を超える場合、超えた文字を除外する
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
@@ -83,7 +83,7 @@ Partial Public Class frm_13_Search
                 txt_start3.ImeMode = ImeMode.Hiragana '日本語入力に設定
                 Dim objEncode As Encoding = Encoding.GetEncoding("Shift_Jis")
                 If objEncode.GetByteCount(txt_start3.Text) > 254 Then
-                    txt_start3.Text = CutByBytes(txt_start3.Text, objEncode, 254)
+                    txt_start3.Text = MC.Str.CutByBytes(txt_start3.Text, objEncode, 254)
                     '文字数を超える場合、超えた文字を除外する
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
@@ -180,7 +180,7 @@ Partial Public Class frm_13_Search
                 ' This is the largest cap: 499 bytes plus the pending key, so 500 single-byte or
                 ' about 250 full-width characters.
                 If objEncode.GetByteCount(txt_start3.Text) > 499 Then
-                    txt_start3.Text = CutByBytes(txt_start3.Text, objEncode, 499)
+                    txt_start3.Text = MC.Str.CutByBytes(txt_start3.Text, objEncode, 499)
                     '文字数を超える場合、超えた文字を除外する
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
@@ -240,14 +240,4 @@ Partial Public Class frm_13_Search
         End Select
 
     End Sub
-
-    ' Returns the longest leading part of value whose byte count fits in maxBytes,
-    ' without splitting a double-byte character.
-    Private Function CutByBytes(ByVal value As String, ByVal enc As Encoding, ByVal maxBytes As Integer) As String
-        Dim n As Integer = value.Length
-        Do While n > 0 AndAlso enc.GetByteCount(value.Substring(0, n)) > maxBytes
-            n -= 1
-        Loop
-        Return value.Substring(0, n)
-    End Function
 End Class

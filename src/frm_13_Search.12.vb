@@ -130,7 +130,7 @@ Partial Public Class frm_13_Search
         End If
         Dim sjis As Encoding = Encoding.GetEncoding("Shift_Jis")
         If iMax > 0 AndAlso sjis.GetByteCount(txt_start3.Text) > iMax Then
-            txt_start3.Text = CutByBytes(txt_start3.Text, sjis, iMax)
+            txt_start3.Text = MC.Str.CutByBytes(txt_start3.Text, sjis, iMax)
             txt_start3.SelectionStart = Len(txt_start3.Text)
         End If
     End Sub

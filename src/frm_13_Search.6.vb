@@ -156,11 +156,7 @@ Partial Public Class frm_13_Search
 
                 sjisEnc = System.Text.Encoding.GetEncoding("Shift_Jis")
                 If sjisEnc.GetByteCount(txt_start1.Text) > 254 Then
-                    Dim sTitle As String = txt_start1.Text
-                    Do While sjisEnc.GetByteCount(sTitle) > 254
-                        sTitle = sTitle.Substring(0, sTitle.Length - 1)
-                    Loop
-                    txt_start1.Text = sTitle
+                    txt_start1.Text = MC.Str.CutByBytes(txt_start1.Text, sjisEnc, 254)
                     txt_start1.SelectionStart = Len(txt_start1.Text)
                 End If
 
@@ -243,7 +239,7 @@ Partial Public Class frm_13_Search
                 txt_start1.ImeMode = System.Windows.Forms.ImeMode.Hiragana
                 sjisEnc = System.Text.Encoding.GetEncoding("Shift_Jis")
                 If sjisEnc.GetByteCount(txt_start1.Text) > 499 Then
-                    txt_start1.Text = CutByBytes(txt_start1.Text, sjisEnc, 499)
+                    txt_start1.Text = MC.Str.CutByBytes(txt_start1.Text, sjisEnc, 499)
                     txt_start1.SelectionStart = Len(txt_start1.Text)
                 End If
 

@@ -63,11 +63,7 @@ Partial Public Class frm_13_Search
             Case "書名", "副書名", "叢書名", "著者名"
                 Dim sjis As Encoding = Encoding.GetEncoding("Shift_Jis")
                 If sjis.GetByteCount(txt_start1.Text) > 254 Then
-                    Dim cut As String = txt_start1.Text
-                    Do While sjis.GetByteCount(cut) > 255
-                        cut = cut.Substring(0, cut.Length - 1)
-                    Loop
-                    txt_start1.Text = cut
+                    txt_start1.Text = MC.Str.CutByBytes(txt_start1.Text, sjis, 255)
                     txt_start1.SelectionStart = Len(txt_start1.Text)
                 End If
             Case "書名ヨミ", "副書名ヨミ", "叢書名ヨミ", "著者名ヨミ"
@@ -151,7 +147,7 @@ Partial Public Class frm_13_Search
                 ' This branch trims to exactly the tested limit of 499 bytes. Other branches test
                 ' one below the byte count they keep.
                 If sjis.GetByteCount(txt_start1.Text) > 499 Then
-                    txt_start1.Text = CutByBytes(txt_start1.Text, sjis, 499)
+                    txt_start1.Text = MC.Str.CutByBytes(txt_start1.Text, sjis, 499)
                     txt_start1.SelectionStart = Len(txt_start1.Text)
                 End If
             Case "備考", "付記"

@@ -72,7 +72,7 @@ Partial Public Class frm_13_Search
                 ' one byte and full-width kana and kanji take two, so 254 bytes hold 254
                 ' half-width or 127 full-width characters.
                 If SJIS.GetByteCount(txt_start2.Text) > 254 Then
-                    txt_start2.Text = CutByBytes(txt_start2.Text, SJIS, 254)
+                    txt_start2.Text = MC.Str.CutByBytes(txt_start2.Text, SJIS, 254)
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
 
@@ -183,11 +183,7 @@ Partial Public Class frm_13_Search
                 ' At two bytes per full-width character, 499 bytes hold 249 full-width characters
                 ' plus one single-byte character.
                 If SJIS.GetByteCount(txt_start2.Text) > 499 Then
-                    Dim trimmed As String = txt_start2.Text
-                    Do While SJIS.GetByteCount(trimmed) > 499
-                        trimmed = trimmed.Substring(0, trimmed.Length - 1)
-                    Loop
-                    txt_start2.Text = trimmed
+                    txt_start2.Text = MC.Str.CutByBytes(txt_start2.Text, SJIS, 499)
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
 

@@ -84,7 +84,7 @@ Partial Public Class frm_13_Search
                     'バイト数が規定値より大きい場合
                     '規定バイト目までの文字列で作成
                     Me.txt_start2.Text = _
-                     CutByBytes(Me.txt_start2.Text, dataStr, 255)
+                     MC.Str.CutByBytes(Me.txt_start2.Text, dataStr, 255)
                     Me.txt_start2.SelectionStart = Len(Me.txt_start2.Text)
 
                 End If
@@ -266,7 +266,7 @@ Partial Public Class frm_13_Search
                     'バイト数が規定値より大きい場合
                     '規定バイト目までの文字列で作成
                     Me.txt_start2.Text = _
-                     CutByBytes(Me.txt_start2.Text, dataStr, 499)
+                     MC.Str.CutByBytes(Me.txt_start2.Text, dataStr, 499)
                     Me.txt_start2.SelectionStart = Len(Me.txt_start2.Text)
 
                 End If

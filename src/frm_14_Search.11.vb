@@ -120,11 +120,7 @@ Partial Public Class frm_14_Search
         End If
         Dim sjis As Encoding = Encoding.GetEncoding("Shift_Jis")
         If iMax > 0 AndAlso sjis.GetByteCount(txt_start3.Text) > iMax Then
-            Dim sCut As String = txt_start3.Text
-            Do While sjis.GetByteCount(sCut) > iMax
-                sCut = sCut.Substring(0, sCut.Length - 1)
-            Loop
-            txt_start3.Text = sCut
+            txt_start3.Text = MC.Str.CutByBytes(txt_start3.Text, sjis, iMax)
             txt_start3.SelectionStart = Len(txt_start3.Text)
         End If
     End Sub

@@ -294,11 +294,7 @@ Partial Public Class frm_14_Search
                 'バイト数の取得
                 If enc.GetByteCount(txt_start1.Text) > 254 Then
                     '最大バイト数を超えている場合は最大バイト数まで減らす
-                    Dim sCut As String = txt_start1.Text
-                    Do While enc.GetByteCount(sCut) > 254
-                        sCut = sCut.Substring(0, sCut.Length - 1)
-                    Loop
-                    txt_start1.Text = sCut
+                    txt_start1.Text = MC.Str.CutByBytes(txt_start1.Text, enc, 254)
 
                     '切り捨て後のデータでカーソル位置調整
                     txt_start1.SelectionStart = VB.Len(txt_start1.Text)
@@ -401,11 +397,7 @@ Partial Public Class frm_14_Search
                 'バイト数の取得
                 If enc.GetByteCount(txt_start1.Text) > 499 Then
                     '最大バイト数を超えている場合は最大バイト数まで減らす
-                    Dim sCut As String = txt_start1.Text
-                    Do While enc.GetByteCount(sCut) > 499
-                        sCut = sCut.Substring(0, sCut.Length - 1)
-                    Loop
-                    txt_start1.Text = sCut
+                    txt_start1.Text = MC.Str.CutByBytes(txt_start1.Text, enc, 499)
 
                     '切り捨て後のデータでカーソル位置調整
                     txt_start1.SelectionStart = VB.Len(txt_start1.Text)

@@ -58,11 +58,7 @@ Partial Public Class frm_14_Search
             Case "書名", "副書名", "叢書名", "著者名"
                 Dim enc0 As Encoding = Encoding.GetEncoding("Shift_Jis")
                 If enc0.GetByteCount(Me.txt_start1.Text) > 254 Then
-                    Dim sCut As String = Me.txt_start1.Text
-                    Do While enc0.GetByteCount(sCut) > 255
-                        sCut = sCut.Substring(0, sCut.Length - 1)
-                    Loop
-                    Me.txt_start1.Text = sCut
+                    Me.txt_start1.Text = MC.Str.CutByBytes(Me.txt_start1.Text, enc0, 255)
                     Me.txt_start1.SelectionStart = Len(Me.txt_start1.Text)
                 End If
             Case "書名ヨミ", "副書名ヨミ", "叢書名ヨミ", "著者名ヨミ" 'char(255)
@@ -152,11 +148,7 @@ Partial Public Class frm_14_Search
                 Dim enc0 As Encoding = Encoding.GetEncoding("Shift_Jis")
                 If enc0.GetByteCount(Me.txt_start1.Text) > 499 Then
                     ' Text of 500 bytes or more is cut to the whole characters in its first 499 bytes.
-                    Dim sCut As String = Me.txt_start1.Text
-                    Do While enc0.GetByteCount(sCut) > 499
-                        sCut = sCut.Substring(0, sCut.Length - 1)
-                    Loop
-                    Me.txt_start1.Text = sCut
+                    Me.txt_start1.Text = MC.Str.CutByBytes(Me.txt_start1.Text, enc0, 499)
                     Me.txt_start1.SelectionStart = Len(Me.txt_start1.Text)
                 End If
             Case "備考", "付記"

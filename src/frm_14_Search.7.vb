@@ -72,11 +72,7 @@ Partial Public Class frm_14_Search
                 ' the field to at most 255 bytes.
                 If response.GetByteCount(txt_start2.Text) > 254 Then
     
-                    Dim sCut As String = txt_start2.Text
-                    Do While response.GetByteCount(sCut) > 254
-                        sCut = sCut.Substring(0, sCut.Length - 1)
-                    Loop
-                    txt_start2.Text = sCut
+                    txt_start2.Text = MC.Str.CutByBytes(txt_start2.Text, response, 254)
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
 
@@ -196,11 +192,7 @@ Partial Public Class frm_14_Search
                 ' cut brings it to 500 bytes, the 250 full-width characters noted above.
                 If response.GetByteCount(txt_start2.Text) > 499 Then
    
-                    Dim sCut As String = txt_start2.Text
-                    Do While response.GetByteCount(sCut) > 499
-                        sCut = sCut.Substring(0, sCut.Length - 1)
-                    Loop
-                    txt_start2.Text = sCut
+                    txt_start2.Text = MC.Str.CutByBytes(txt_start2.Text, response, 499)
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
 

@@ -54,11 +54,7 @@ Partial Public Class frm_14_Search
             Case "書名", "副書名", "叢書名", "著者名"
                 sjis = System.Text.Encoding.GetEncoding("Shift_Jis")
                 If sjis.GetByteCount(txt_start2.Text) > 254 Then
-                    Dim sCut As String = txt_start2.Text
-                    Do While sjis.GetByteCount(sCut) > 255
-                        sCut = sCut.Substring(0, sCut.Length - 1)
-                    Loop
-                    txt_start2.Text = sCut
+                    txt_start2.Text = MC.Str.CutByBytes(txt_start2.Text, sjis, 255)
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
 
@@ -157,11 +153,7 @@ Partial Public Class frm_14_Search
                 ' This limit keeps 499 bytes, while the other limits here keep one byte more than
                 ' the number checked.
                 If sjis.GetByteCount(txt_start2.Text) > 499 Then
-                    Dim sCut As String = txt_start2.Text
-                    Do While sjis.GetByteCount(sCut) > 499
-                        sCut = sCut.Substring(0, sCut.Length - 1)
-                    Loop
-                    txt_start2.Text = sCut
+                    txt_start2.Text = MC.Str.CutByBytes(txt_start2.Text, sjis, 499)
                     txt_start2.SelectionStart = Len(txt_start2.Text)
                 End If
 

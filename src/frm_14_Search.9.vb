@@ -64,11 +64,7 @@ Partial Public Class frm_14_Search
                 'バイト数の取得
                 If byte_start14.GetByteCount(txt_start3.Text) > 254 Then
                     'バイト数を超えていたら超えた文字を取り除く
-                    Dim cut_start14 As String = txt_start3.Text
-                    Do While byte_start14.GetByteCount(cut_start14) > 254
-                        cut_start14 = cut_start14.Substring(0, cut_start14.Length - 1)
-                    Loop
-                    txt_start3.Text = cut_start14
+                    txt_start3.Text = MC.Str.CutByBytes(txt_start3.Text, byte_start14, 254)
                     'カーソルを最後尾に移動
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If
@@ -195,11 +191,7 @@ Partial Public Class frm_14_Search
                 'バイト数の取得
                 If byte_start12.GetByteCount(txt_start3.Text) > 499 Then
                     'バイト数を超えていたら超えた文字を取り除く
-                    Dim sCut As String = txt_start3.Text
-                    Do While byte_start12.GetByteCount(sCut) > 499
-                        sCut = sCut.Substring(0, sCut.Length - 1)
-                    Loop
-                    txt_start3.Text = sCut
+                    txt_start3.Text = MC.Str.CutByBytes(txt_start3.Text, byte_start12, 499)
                     'カーソルを最後尾に移動
                     txt_start3.SelectionStart = Len(txt_start3.Text)
                 End If

@@ -92,11 +92,7 @@ Partial Public Class frm_Etc_Yoyaku
         ' bytes. The test is > 9, so a code of exactly 10 bytes is rewritten unchanged and the
         ' caret moves to the end.
         If ens.GetByteCount(txt_Code.Text) > 9 Then
-            Dim sCut As String = txt_Code.Text
-            Do While ens.GetByteCount(sCut) > 10
-                sCut = sCut.Substring(0, sCut.Length - 1)
-            Loop
-            txt_Code.Text = sCut
+            txt_Code.Text = MC.Str.CutByBytes(txt_Code.Text, ens, 10)
             txt_Code.SelectionStart = Len(txt_Code.Text)
         End If
         If e.KeyChar = ChrW(Keys.Enter) Then

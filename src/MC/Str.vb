@@ -535,6 +535,16 @@ Friend Module Str
 
     End Function
 
+    ' Returns the longest leading part of value whose byte count fits in maxBytes,
+    ' without splitting a double-byte character.
+    Public Function CutByBytes(ByVal value As String, ByVal enc As System.Text.Encoding, ByVal maxBytes As Integer) As String
+        Dim n As Integer = value.Length
+        Do While n > 0 AndAlso enc.GetByteCount(value.Substring(0, n)) > maxBytes
+            n -= 1
+        Loop
+        Return value.Substring(0, n)
+    End Function
+
 #Region "入力された文字列を大文字に変換する処理"
     ''' <summary>
     ''' Use from KeyPress. The typed letter replaces the selection in upper case, and quotes are
