@@ -308,7 +308,6 @@ Partial Public Class frm_Etc_Yoyaku
             Sql = Sql & "Ｔ＿予約.ID, "
             Sql = Sql & "Ｔ＿利用者.利用者番号, "
             Sql = Sql & "Ｔ＿利用者.利用者氏名, "
-            Sql = Sql & "'', "
             Sql = Sql & "Ｔ＿図書詳細.書名, "
             Sql = Sql & "Ｔ＿利用者.ふりがな, "
             Sql = Sql & "Ｔ＿利用者.性別 "
@@ -335,7 +334,6 @@ Partial Public Class frm_Etc_Yoyaku
             Sql = Sql & "Ｔ＿利用者.利用者番号, "
             Sql = Sql & "ISNULL(Ｔ＿利用者.利用者氏名,''), "
             Sql = Sql & "Ｔ＿利用者.利用者名, "
-            Sql = Sql & "'', "
             Sql = Sql & "ISNULL(Ｔ＿図書詳細.書名,''), "
             Sql = Sql & "ISNULL(Ｔ＿利用者.ふりがな,''), "
             Sql = Sql & "Ｔ＿利用者.性別 "
@@ -435,8 +433,9 @@ Partial Public Class frm_Etc_Yoyaku
             End While
 
         Catch ex As Exception
-            ' No message is shown. After a failure the grid stays empty, because its rows were
-            ' cleared above.
+            ' The full exception text is shown, as in YoyakuUserSerch. After a failure the grid
+            ' stays empty, because its rows were cleared above.
+            MessageBox.Show(ex.ToString)
             If oDataReader Is Nothing = False Then
                 oDataReader.Close()
             End If

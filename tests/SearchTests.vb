@@ -296,6 +296,13 @@ Public Class SearchTests
             f.GetType().GetField("Flg_Yayakumei", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(f, "1")
             Type(f, "601")
             Assert.Equal({"ひかりの森 ＊＊＊＊＊＊"}, f.tblYoyaku.Rows.Cast(Of DataRow)().Select(Function(r) r("書名") & " " & r("生徒氏名")))
+            ' The accession screen (frm_12_Ukeire) hands in a book ID: that book's reservations are listed.
+            f.OwnerFormName = "frm_12_Ukeire"
+            For Each hidden In {"1", "0"}
+                f.GetType().GetField("Flg_Yayakumei", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(f, hidden)
+                Run(Sub() f.txt_BookID = "6003")
+                Assert.Equal({"ひかりの森"}, f.tblYoyaku.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("書名"))))
+            Next
             f.Close()
         Finally
             Answer = DialogResult.OK
