@@ -381,8 +381,8 @@ Public Class DataGridImageTextBoxColumn
         '現在値を取得
         Dim val As Object = Me.GetColumnValueAtRow(source, rowNum)
         '値がnullの時は描画しない
-        If val Is Nothing Then
-            ' A Nothing value paints nothing at all, not even the background.
+        If val Is Nothing OrElse TypeOf val Is DBNull Then
+            ' A Nothing or DBNull value paints nothing at all, not even the background.
             Return
         End If
 
