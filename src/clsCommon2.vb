@@ -181,8 +181,8 @@ Imports System.Text
 
                Dim path = dir & "\S_" & dtm2 & "_" & dtm.ToString("yyyyMMdd_HHmmss") & ".csv"
 
-               ' A2, A4 and A8 must be date strings that CDate can parse. Otherwise the exception
-               ' is swallowed and no record is written.
+               ' A2, A4 and A8 must be date strings that CDate can parse. Otherwise no record is
+               ' written and the exception goes on to the caller, as one from the file does.
                Tourokubi = CDate(A2)
                TourokubiStr = Tourokubi.ToString("yyyyMMdd")
                Yosokubi = CDate(A4)
@@ -212,6 +212,7 @@ Imports System.Text
                    sw = New StreamWriter(path, True, System.Text.Encoding.GetEncoding("Shift-JIS"))
                    sw.WriteLine(logMsg)
                Catch ex2 As Exception
+                   Throw
                Finally
                    If sw IsNot Nothing Then
                        sw.Close()
@@ -220,7 +221,7 @@ Imports System.Text
                End Try
 
            Catch ex3 As Exception
-
+               Throw
            End Try
 
        End Sub
